@@ -1,0 +1,5 @@
+''' <summary>
+''' Declares no members, so it carries no state or behaviour.
+''' </summary>
+Public Class Class1
+End Class
