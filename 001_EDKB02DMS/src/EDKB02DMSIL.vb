@@ -827,6 +827,43 @@ Public Class EDKB02DMSIL
         ExcelTimer.Enabled = False
     End Sub
 
+    Public Function Convert_Word(filename As String, outputfile As String) As Boolean
+        '''''''''''''''''' Word Guard'''''''''''''''''''''''''''
+        WordTimer.Interval = 40000
+        WordTimer.Enabled = True
+
+        Try
+            Dim doc As Word.Document = w.Documents.Open(filename.ToString)
+            doc.ExportAsFixedFormat(outputfile.ToString, Word.WdExportFormat.wdExportFormatPDF)
+            doc.Close(False)
+            ' closes the Document object
+
+            WordTimer.Enabled = False
+
+
+            System.Threading.Thread.Sleep(1000)
+
+            Return True
+
+        Catch ex As Exception
+            PDebug("Fehler::Convert Word: " & ex.Message)
+            '''' RESET ''''
+            Try
+                w = Nothing
+            Catch
+            End Try
+            Try
+                'creates COM object for word application
+                w = New Word.Application
+            Catch
+            End Try
+
+            Return False
+
+        End Try
+
+    End Function
+
     Public Function Convert_Excel(filename As String, outputfile As String) As Boolean
         '''''''''''''''''' Excel Guard'''''''''''''''''''''''''''
         ExcelTimer.Interval = 40000

@@ -1,0 +1,19 @@
+#!/usr/bin/env bash
+# Builds every project, starts the stand-ins and runs all test assemblies under Mono.
+set -eu
+cd "$(dirname "$0")/.."
+dotnet build EDKB.slnx -v q -nologo
+bash stubs/standins.sh start
+trap 'bash stubs/standins.sh stop' EXIT
+export MONO_IOMAP=all
+pakete=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')
+log=$(mktemp)
+set +e
+mono "$pakete/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" tests/*/bin/Debug/net48/*.Tests.dll -parallel none | tee "$log"
+rc=${PIPESTATUS[0]}
+set -e
+# the plain closing line: passed and failed over all assemblies
+awk '/Total: [0-9]+, Errors/ { gsub(",", ""); t+=$2; e+=$4; f+=$6; s+=$8 }
+     END { printf "%d passed, %d failed, %d skipped\n", t-e-f-s, e+f, s }' "$log"
+rm -f "$log"
+exit $rc
