@@ -13,7 +13,7 @@ mono "$pakete/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" tests/*/
 rc=${PIPESTATUS[0]}
 set -e
 # the plain closing line: passed and failed over all assemblies
-awk '/Total: [0-9]+, Errors/ { gsub(",", ""); t+=$2; e+=$4; f+=$6; s+=$8 }
-     END { printf "%d passed, %d failed, %d skipped\n", t-e-f-s, e+f, s }' "$log"
+awk '/Total: *[0-9]+, Errors/ && !/GRAND/ { for (i = 1; i < NF; i++) n[$i] += $(i+1) }
+     END { printf "%d passed, %d failed, %d skipped\n", n["Total:"]-n["Errors:"]-n["Failed:"]-n["Skipped:"], n["Errors:"]+n["Failed:"], n["Skipped:"] }' "$log"
 rm -f "$log"
 exit $rc

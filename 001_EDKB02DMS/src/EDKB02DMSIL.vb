@@ -180,8 +180,8 @@ Public Class EDKB02DMSIL
         End If
         ps = ps.Replace("&body&", body)
 
-        ' The same script file is overwritten on every call. Process.Start returns without waiting
-        ' for PowerShell to finish.
+        ' The same script file is overwritten on every call, so each call waits for PowerShell to
+        ' finish before the next one can replace the script.
         Dim writer As New StreamWriter(My.Settings.SendMailPath & My.Settings.SendMailFile)
         writer.Write(ps)
         writer.Close()
@@ -189,7 +189,7 @@ Public Class EDKB02DMSIL
         ps = My.Settings.SendMailCmd
         ps = ps & My.Settings.SendMailPath & My.Settings.SendMailFile
         PDebug("Mailversand: " & ps)
-        Process.Start("powershell.exe", ps)
+        Process.Start("powershell.exe", ps).WaitForExit()
 
 
     End Function

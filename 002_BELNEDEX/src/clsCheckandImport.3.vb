@@ -30,24 +30,24 @@ Partial Public Class clsCheckandImport
             Dim neuanlagenr As Long = mykeytabelle.get_dbkey("Interessent")
 
             partnerclass.cpMainConnectionProvider = conn_edoka
-            partnerclass.sBKPAR00 = IndexData.Rows(datarow)(5)
-            partnerclass.sBEBAN012 = IndexData.Rows(datarow)(10)
+            partnerclass.sBKPAR00 = CStr(IndexData.Rows(datarow)(5))
+            partnerclass.sBEBAN012 = CStr(IndexData.Rows(datarow)(10))
             partnerclass.sTXADZ012 = ""
-            partnerclass.sTXADZ022 = IndexData.Rows(datarow)(7)
-            partnerclass.sTXADZ032 = IndexData.Rows(datarow)(6)
+            partnerclass.sTXADZ022 = CStr(IndexData.Rows(datarow)(7))
+            partnerclass.sTXADZ032 = CStr(IndexData.Rows(datarow)(6))
             partnerclass.sTXADZ042 = ""
-            partnerclass.sTXADZ052 = IndexData.Rows(datarow)(8)
+            partnerclass.sTXADZ052 = CStr(IndexData.Rows(datarow)(8))
             partnerclass.sTXADZ062 = ""
-            partnerclass.sTXADZ072 = IndexData.Rows(datarow)(9)
+            partnerclass.sTXADZ072 = CStr(IndexData.Rows(datarow)(9))
 
             partnerclass.sTXADZ011 = ""
             partnerclass.sTXADZ021 = ""
             partnerclass.sBEBAN011 = ""
 
             ' Joined columns get a single space between them, e.g. "A" and "B" become "A B".
-            partnerclass.sTXADZ011 = IndexData.Rows(datarow)(6) + " " + IndexData.Rows(datarow)(7)
-            partnerclass.sTXADZ021 = IndexData.Rows(datarow)(8)
-            partnerclass.sTXADZ031 = IndexData.Rows(datarow)(9) + " " + IndexData.Rows(datarow)(10)
+            partnerclass.sTXADZ011 = CStr(IndexData.Rows(datarow)(6) + " " + IndexData.Rows(datarow)(7))
+            partnerclass.sTXADZ021 = CStr(IndexData.Rows(datarow)(8))
+            partnerclass.sTXADZ031 = CStr(IndexData.Rows(datarow)(9) + " " + IndexData.Rows(datarow)(10))
             partnerclass.sTXADZ041 = ""
             partnerclass.sTXADZ051 = ""
             partnerclass.sTXADZ061 = ""

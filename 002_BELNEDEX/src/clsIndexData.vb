@@ -56,7 +56,6 @@ Public Class clsIndexData
                         ' The first empty line ends the file; lines after it are not read.
                         If line = "" Or line = Nothing Then
                             objReader.Close()
-                            Rename(Me.IndexFileName, Me.IndexFileName & "." & Format(Now(), "yyyyMMddHHmmss"))
                             If Me.Indexdata.Rows.Count > 0 Then
                                 Return (True)
                             Else

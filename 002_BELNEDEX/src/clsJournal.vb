@@ -193,7 +193,7 @@ Public Class clsJournal
             Journal.iImport_JobNr = Globals.Journal.JournalNr
             Journal.cpMainConnectionProvider = conn_journale
             Journal.SelectOne()
-            Journal.iApplikationNr = Herkunftsapplikation.Rows(0)(0)
+            Journal.iApplikationNr = CInt(Herkunftsapplikation.Rows(0)(0))
             conn_journale.OpenConnection()
             Journal.Update()
             conn_journale.CloseConnection(True)

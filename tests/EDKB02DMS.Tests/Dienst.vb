@@ -56,6 +56,26 @@ Public Module Werkzeuge
         End Using
     End Function
 
+    ''' <summary>
+    ''' The mails from the given sender that the SMTP stand-in received and whose text holds the given
+    ''' line (quoted-printable, as PowerShell sends it). Waits up to 60 s for the first one.
+    ''' </summary>
+    Public Function Mails(absender As String, zeile As String) As List(Of String)
+        Dim run As String = Environment.GetEnvironmentVariable("EDKB_RUN")
+        If String.IsNullOrEmpty(run) Then run = "/tmp/edkb-standins"
+        Dim gefunden As New List(Of String)
+        For i As Integer = 1 To 120
+            gefunden.Clear()
+            For Each f As String In Directory.GetFiles(Path.Combine(run, "mail", "new"))
+                Dim text As String = File.ReadAllText(f)
+                If text.Contains("From: " & absender) And text.Contains(zeile) Then gefunden.Add(text)
+            Next
+            If gefunden.Count > 0 And i > 6 Then Exit For
+            Threading.Thread.Sleep(500)
+        Next
+        Return gefunden
+    End Function
+
     Public Function PdfText(datei As String) As String
         Return Ausfuehren("pdftotext", """" & datei & """ -")
     End Function

@@ -210,7 +210,7 @@ Namespace My
 
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("-NoProfile -NonInteractive -File ")>  _
+         Global.System.Configuration.DefaultSettingValueAttribute("-NoProfile -NonInteractive -Command &")>  _
         Public ReadOnly Property SendMailCmd() As String
             Get
                 Return CType(Me("SendMailCmd"),String)

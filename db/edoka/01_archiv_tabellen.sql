@@ -1,0 +1,125 @@
+-- Archive tables of EDOKA, shared by EDKB02DMS and BELNEDEX (MariaDB form of the SQL Server tables).
+-- Columns as 002_BELNEDEX/src/edokadb (clsDokument, clsDokument_status, clsStatushistory) and
+-- 001_EDKB02DMS/src/clsDB.vb use them. SQL Server bit is TINYINT(1) here, so that it comes back as Boolean.
+-- Only tables; the pr_* procedures come with the BELNEDEX work.
+
+CREATE TABLE dokument (
+    dokumentid varchar(22) NOT NULL PRIMARY KEY,
+    mitarbeiternr int,
+    mitarbeiternr1 int,
+    nrpar00 int,
+    dokumentidn varchar(20),
+    dokumentname varchar(255),
+    ersteller int,
+    erstellerteam int,
+    erstelltam datetime,
+    mutierer int,
+    mutierertieam int,
+    mutiertam datetime,
+    speicherort varchar(255),
+    gesperrt tinyint(1),
+    gesperrt_durch int,
+    gesperrtam datetime,
+    bezeichnung varchar(255),
+    bemerkung varchar(255),
+    auserstuebernahme tinyint(1),
+    dokumenttypnr int,
+    unvollstaendig tinyint(1),
+    bemerkunguvm varchar(255),
+    bereit_zur_archivierung tinyint(1),
+    ausgangsarchiviert tinyint(1),
+    datum_ausgangsarchivierung datetime,
+    ma_ausgangsarchivierung int,
+    zu_retournieren tinyint(1),
+    eingangsarchiviert tinyint(1),
+    datum_eingangsarchivierung datetime,
+    ma_eingangsarchivierung int,
+    status_edoka_batch_ausgang int,
+    status_edoka_batch_eingang int,
+    loeschgrund varchar(255),
+    coldstatus int,
+    versandadresse varchar(1024),
+    barcodenr int,
+    colddokumentid varchar(255),
+    amsdokument tinyint(1),
+    verantwortlich int,
+    zustaendiger int,
+    unterschriftlinks int,
+    unterschriftrechts int,
+    postzustellung int,
+    aktiv tinyint(1),
+    statusnr int,
+    zustaendig_kube tinyint(1),
+    zustelladresse varchar(255),
+    vertraulich tinyint(1),
+    erstellungsdatum datetime,
+    archivierungsdatum datetime,
+    termin datetime,
+    mutiererteam int,
+    anredezustelladresse varchar(255),
+    dokdurchkubeweitergegeben int,
+    bck int,
+    bearbeitungszeit_in_minuten int,
+    monierung_in_tagen int,
+    aufbewahrung_elektronisch int,
+    aufbewahrung_phaysisch int,
+    in_edoka_datenbank int,
+    bearbeitung_nach_abschluss int,
+    coldfolder varchar(255),
+    coldschema varchar(255),
+    erinnerungam datetime,
+    FANummer1 varchar(128),
+    FANummer2 varchar(128),
+    fapartnerwechsel tinyint(1),
+    FAStatuswechsel tinyint(1),
+    FAVerantwortlicherwechsel tinyint(1),
+    BedRDokumentid varchar(22),
+    BedRRetourniert tinyint(1),
+    BRVernichtungnachTagen int,
+    officedokumentgeloescht tinyint(1),
+    fanummer3 varchar(128),
+    vvnr varchar(25),
+    AnzeigeStatus int,
+    bl_scan tinyint(1),
+    bldossier tinyint(1)
+);
+
+-- The status rows of a document (its workflow); dokument.statusnr and statushistory.status hold a
+-- dokument_statusnr. The column is spelled dokumenitid, as the code spells it.
+CREATE TABLE dokument_status (
+    dokument_statusnr int NOT NULL AUTO_INCREMENT PRIMARY KEY,
+    dokumenitid varchar(22),
+    status_bezeichnungnr int,
+    bezeichnung varchar(50),
+    reihenfolge varchar(50),
+    folgestatus_durch_anderen_verantwortlichen tinyint(1),
+    dokument_bearbeitung_moeglich tinyint(1),
+    erledigung_ab int,
+    dokument_ausgangsarchivierung tinyint(1),
+    dokument_bearbeitung_abgeschlossen tinyint(1),
+    aktiv tinyint(1),
+    erstellt_am datetime,
+    mutierer int,
+    KEY (dokumenitid)
+);
+
+-- BELNEDEX passes its own key (from its key table); sp_edoka_onbase @fnkt 3 lets the number be drawn.
+CREATE TABLE statushistory (
+    statushistorynr int NOT NULL AUTO_INCREMENT PRIMARY KEY,
+    status int NOT NULL,
+    mandantnr int,
+    aktiv tinyint(1),
+    erstellt_am datetime,
+    mutiert_am datetime,
+    mutierer int,
+    dokumentid varchar(22),
+    verantwortlich int,
+    KEY (dokumentid)
+);
+
+-- The document's bytes. Both programs read and write it with "select *" and use column 1 as the bytes,
+-- so the column order matters.
+CREATE TABLE doks (
+    dokumentid varchar(22) NOT NULL PRIMARY KEY,
+    dokument longblob
+);
