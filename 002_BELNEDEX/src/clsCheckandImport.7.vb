@@ -236,7 +236,7 @@ Partial Public Class clsCheckandImport
 
             ' Column 16 holds the Ausgangsdatum. It also becomes the Archivierungsdatum and field
             ' 5 of both index types below.
-            If IndexData.Rows(datarow)(16) <> "" Then dokclass.daArchivierungsdatum = IndexData.Rows(datarow)(16)
+            If IndexData.Rows(datarow)(16) <> "" Then dokclass.daArchivierungsdatum = CDate(IndexData.Rows(datarow)(16))
             ' A non-empty column 14 sets the Ersteller to the current Mitarbeiternr, not to the
             ' column's value.
             If IndexData.Rows(datarow)(14) <> "" Then dokclass.iErsteller = Mitarbeiternr
@@ -314,7 +314,7 @@ Partial Public Class clsCheckandImport
         ' Errors while closing after SelectOne are ignored so the update can go ahead.
         Try : conn_edoka.CloseConnection(True) : Catch : End Try
 
-        x.sDokumentname = IndexData.Rows(datarow)(12)
+        x.sDokumentname = CStr(IndexData.Rows(datarow)(12))
         x.iStatusnr = Dokumentstatus_erstellen_und_Status_Setzen(datarow, False, 0)
         ' Clearing both archived flags and Colddokumentid and setting Bereit_zur_archivierung
         ' marks the replaced file to be archived again as a new document.

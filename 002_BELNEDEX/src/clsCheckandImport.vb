@@ -273,7 +273,7 @@ Partial Public Class clsCheckandImport
                 ' twice counts twice against the confirmed count.
                 For i = 0 To Me.IndexData.Rows.Count - 1
 
-                    clsedoka.sDokumentid = Me.IndexData.Rows(i).Item("dokumentid")
+                    clsedoka.sDokumentid = CStr(Me.IndexData.Rows(i).Item("dokumentid"))
                     clsedoka.cpMainConnectionProvider = Globals.conn_edoka
                     dt_ergebnis.Rows.Clear()
                     dt_ergebnis = clsedoka.SelectOne()
@@ -354,6 +354,7 @@ Partial Public Class clsCheckandImport
 
         Com1.Parameters.Add(New SqlParameter("@betreff", SqlDbType.VarChar, 255, ParameterDirection.Input, True, 10, 0, "", DataRowVersion.Proposed, Subject))
         Com1.Parameters.Add(New SqlParameter("@meldung", SqlDbType.VarChar, 255, ParameterDirection.Input, True, 10, 0, "", DataRowVersion.Proposed, Inhalt))
+        Com1.Parameters.Add(New SqlParameter("@errorcode", SqlDbType.Int, 4, ParameterDirection.Output, True, 10, 0, "", DataRowVersion.Proposed, 0))
 
 
         ' SP
