@@ -133,7 +133,7 @@ Public Class clsJournal
            If Herkunftsapplikation.Rows.Count = 0 Then
                Journaleintrag.sApplikationsnr = 0
            Else
-               Journaleintrag.sApplikationsnr = Herkunftsapplikation.Rows(0)(0)
+               Journaleintrag.sApplikationsnr = CStr(Herkunftsapplikation.Rows(0)(0))
            End If
        Catch
            Journaleintrag.sApplikationsnr = 0

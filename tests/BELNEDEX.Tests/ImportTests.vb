@@ -98,6 +98,7 @@ Public Class ImportTests
             "ADD,,VV 12-345,,,,,,,,,KONTOAUSZUG,{0}_3.pdf,PDF,,,,IMP_CSV")
         Dim e As DataRow() = Importiert(l)
         Assert.Equal(3, e.Length)
+        Assert.All(e, Sub(x) Assert.Equal("801", CStr(x("Applikationsnr"))))
         Dim d As DataRow() = e.Select(Function(x) Dokument(l, x)).ToArray()
         Assert.Equal({100001, 100002, 100003}, d.Select(Function(x) CInt(x("nrpar00"))))
         Assert.Equal({5001, 5002, 5001}, d.Select(Function(x) CInt(x("dokumenttypnr"))))
