@@ -8,7 +8,6 @@ Public Class AenderungTests
 
     Private Const Eingang As String = "/tmp/edkb08/input/"
     Private Const BCK As String = "OFFEDK0002023BCK000001"   ' Barcode-Kleber 4712001, noch nicht eingescannt
-    Private Shared ReadOnly Ordner As String = AppDomain.CurrentDomain.BaseDirectory
 
     Private Shared Function Inhalt(ByVal datei As String) As Byte()
         Return Text.Encoding.ASCII.GetBytes("%PDF-1.4 " & datei & vbLf)
@@ -55,18 +54,6 @@ Public Class AenderungTests
             Finally
                 If Not p.HasExited Then p.Kill()
             End Try
-        End Using
-    End Function
-
-    Private Shared Function Sql(ByVal db As String, ByVal text As String, ByVal ParamArray werte() As Object) As DataTable
-        Dim cs As String = File.ReadAllLines(Path.Combine(Ordner, "edokaconn.cfg"))(0).Replace("Initial Catalog=EDOKA;", "Initial Catalog=" & db & ";")
-        Using c As New Data.SqlClient.SqlConnection(cs), cmd As New Data.SqlClient.SqlCommand(text, c), da As New Data.SqlClient.SqlDataAdapter(cmd)
-            For i As Integer = 0 To werte.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, werte(i))
-            Next
-            Dim t As New DataTable
-            da.Fill(t)
-            Return t
         End Using
     End Function
 

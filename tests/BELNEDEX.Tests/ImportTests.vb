@@ -7,7 +7,6 @@ Public Class ImportTests
 
     Private Const Eingang As String = "/tmp/edkb08/input/"
     Private Const Temp As String = "/tmp/edkb08/temp/"
-    Private Shared ReadOnly Ordner As String = AppDomain.CurrentDomain.BaseDirectory
 
     ''' <summary>Ergebnis einer Verarbeitung: Job, Name der Indexdatei (ohne .ind), Inhalte der Dokumente.</summary>
     Private Class Lauf
@@ -43,19 +42,6 @@ Public Class ImportTests
         End Using
         Directory.Delete(evt, True)
         Return l
-    End Function
-
-    ''' <summary>Abfrage über System.Data.SqlClient gegen den SQL-Server-Stand-in (Verbindung wie edokaconn.cfg).</summary>
-    Private Shared Function Sql(ByVal db As String, ByVal text As String, ByVal ParamArray werte() As Object) As DataTable
-        Dim cs As String = File.ReadAllLines(Path.Combine(Ordner, "edokaconn.cfg"))(0).Replace("Initial Catalog=EDOKA;", "Initial Catalog=" & db & ";")
-        Using c As New Data.SqlClient.SqlConnection(cs), cmd As New Data.SqlClient.SqlCommand(text, c), da As New Data.SqlClient.SqlDataAdapter(cmd)
-            For i As Integer = 0 To werte.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, werte(i))
-            Next
-            Dim t As New DataTable
-            da.Fill(t)
-            Return t
-        End Using
     End Function
 
     Private Shared Function Eintraege(ByVal l As Lauf) As DataTable

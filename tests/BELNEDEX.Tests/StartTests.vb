@@ -87,3 +87,18 @@ Public Class StartTests
     End Sub
 
 End Class
+
+''' <summary>Abfrage über System.Data.SqlClient gegen den SQL-Server-Stand-in (Verbindung wie edokaconn.cfg, Datenbank db).</summary>
+Public Module Datenbank
+    Public Function Sql(ByVal db As String, ByVal text As String, ByVal ParamArray werte() As Object) As DataTable
+        Dim cs As String = File.ReadAllLines(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "edokaconn.cfg"))(0).Replace("Initial Catalog=EDOKA;", "Initial Catalog=" & db & ";")
+        Using c As New Data.SqlClient.SqlConnection(cs), cmd As New Data.SqlClient.SqlCommand(text, c), da As New Data.SqlClient.SqlDataAdapter(cmd)
+            For i As Integer = 0 To werte.Length - 1
+                cmd.Parameters.AddWithValue("@p" & i, werte(i))
+            Next
+            Dim t As New DataTable
+            da.Fill(t)
+            Return t
+        End Using
+    End Function
+End Module

@@ -44,18 +44,6 @@ Public Class XmlCanonSpTests
         Return name
     End Function
 
-    Private Shared Function Sql(ByVal db As String, ByVal text As String, ByVal ParamArray werte() As Object) As DataTable
-        Dim cs As String = File.ReadAllLines(Path.Combine(Ordner, "edokaconn.cfg"))(0).Replace("Initial Catalog=EDOKA;", "Initial Catalog=" & db & ";")
-        Using c As New Data.SqlClient.SqlConnection(cs), cmd As New Data.SqlClient.SqlCommand(text, c), da As New Data.SqlClient.SqlDataAdapter(cmd)
-            For i As Integer = 0 To werte.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, werte(i))
-            Next
-            Dim t As New DataTable
-            da.Fill(t)
-            Return t
-        End Using
-    End Function
-
     ''' <summary>Die Journaleinträge zu den Indexdateien eines Laufs (Statustext), in ihrer Reihenfolge.</summary>
     Private Shared Function Journal(ByVal name As String) As String()
         Return Sql("EDOKA_Journale", "select e.Statustext from import_eintrag e where e.Import_JobNr in (select f.Import_JobNr from import_eintrag f " &
