@@ -383,9 +383,7 @@ Partial Public Class clsCheckandImport
             ' If the input file cannot be opened, the exception goes to the outer Catch. There it
             ' is swallowed, and nothing is logged or saved.
             Dim stream As FileStream = New FileStream(CStr(Globals.Params.Inputverzeichnis + IndexData.Rows(datarow_nr).Item("Dateiname")), FileMode.Open, FileAccess.Read)
-            ' ReDim takes an upper bound, so the array holds Length + 1 bytes. The last byte stays
-            ' 0 and is stored along with the file.
-            ReDim blob(stream.Length)
+            ReDim blob(stream.Length - 1)
             Try
                 stream.Read(blob, 0, stream.Length)
                 stream.Close()

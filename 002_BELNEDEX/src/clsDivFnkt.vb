@@ -117,7 +117,7 @@ Public Class clsDivFnkt
 
             'Open the image to be stored in the database
             Dim fs As New FileStream(sDokumentName, FileMode.Open, FileAccess.Read)
-            Dim imgByteArr(fs.Length) As Byte
+            Dim imgByteArr(fs.Length - 1) As Byte
             Try
                 fs.Read(imgByteArr, 0, fs.Length)
                 fs.Close()
@@ -192,7 +192,7 @@ Public Class clsDivFnkt
 
             'Open the image to be stored in the database
             Dim fs As New FileStream(sdokumentname, FileMode.Open, FileAccess.Read)
-            Dim imgByteArr(fs.Length) As Byte
+            Dim imgByteArr(fs.Length - 1) As Byte
             Try
                 fs.Read(imgByteArr, 0, fs.Length)
                 fs.Close()
@@ -257,7 +257,7 @@ Public Class clsDivFnkt
         Dim fs As New FileStream(datei, FileMode.Open, FileAccess.Read)
         ' The FileStream is opened outside the Try, so a missing file throws to the caller instead
         ' of returning False.
-        Dim imgByteArr(fs.Length) As Byte
+        Dim imgByteArr(fs.Length - 1) As Byte
         Try
             fs.Read(imgByteArr, 0, fs.Length)
             fs.Close()

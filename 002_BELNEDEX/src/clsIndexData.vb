@@ -105,7 +105,7 @@ Public Class clsIndexData
 
             'Open the image to be stored in the database
             Dim fs As New FileStream(filename, FileMode.Open, FileAccess.Read)
-            Dim imgByteArr(fs.Length) As Byte
+            Dim imgByteArr(fs.Length - 1) As Byte
             Try
                 fs.Read(imgByteArr, 0, fs.Length)
                 fs.Close()

@@ -371,4 +371,6 @@ INSERT INTO key_tabelle (beschreibung, key_wert, mandantnr, aktiv, erstellt_am) 
 
 INSERT INTO status_vorlage VALUES
 (0, 0, 1, 1, 'erstellt'), (0, 0, 2, 3, 'Dokument erfasst'), (0, 0, 3, 5, 'archiviert'),
-(1, 0, 1, 1, 'erstellt'), (1, 0, 2, 2, 'versandt'), (1, 0, 3, 3, 'Barcodedokument erfasst'), (1, 0, 4, 5, 'archiviert');
+(1, 0, 1, 1, 'erstellt'), (1, 0, 2, 2, 'versandt'), (1, 0, 3, 3, 'Barcodedokument erfasst'), (1, 0, 4, 5, 'archiviert'),
+(0, 1, 1, 1, 'erstellt'), (0, 1, 2, 3, 'Dokument erfasst'), (0, 1, 3, 5, 'archiviert'),
+(1, 1, 1, 1, 'erstellt'), (1, 1, 2, 2, 'versandt'), (1, 1, 3, 3, 'Barcodedokument erfasst'), (1, 1, 4, 5, 'archiviert');

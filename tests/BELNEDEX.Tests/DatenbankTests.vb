@@ -31,9 +31,7 @@ Public Class DatenbankTests
                 da.SelectCommand.Parameters.AddWithValue("@id", id)
                 da.Fill(dt)
                 Assert.Equal(1, dt.Rows.Count)
-                ' Save_To_DB's array is one byte longer than the file (Dim x(fs.Length)).
-                Dim gespeichert() As Byte = CType(dt.Rows(0)(0), Byte())
-                Assert.Equal(inhalt, gespeichert.Take(inhalt.Length).ToArray())
+                Assert.Equal(inhalt, CType(dt.Rows(0)(0), Byte()))
             End Using
         Next
     End Sub

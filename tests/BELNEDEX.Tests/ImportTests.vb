@@ -64,7 +64,7 @@ Public Class ImportTests
         Assert.Single(Sql("EDOKA", "select * from dokument_information where dokumentid = @p0 and wert like 'Applikation;IMP_%'", id).Rows)
         Dim bytes As Byte() = CType(Sql("EDOKA", "select dokument from doks where dokumentid = @p0", id).Rows(0)(0), Byte())
         Dim datei As Byte() = l.Dokumente(CStr(e("Dateiname")))
-        Assert.Equal(datei, bytes.Take(datei.Length))
+        Assert.Equal(datei, bytes)
         Return d.Rows(0)
     End Function
 
@@ -100,11 +100,12 @@ Public Class ImportTests
         Dim job As DataRow = Sql("EDOKA_Journale", "select * from import_job where Import_JobNr = @p0", l.Job).Rows(0)
         Assert.False(IsDBNull(job("Ende_TS")))
         Assert.Equal(801, CInt(job("ApplikationNr")))
-        Assert.Equal(l.Ind, CType(job("Indexdatei"), Byte()).Take(l.Ind.Length))
+        Assert.Equal(l.Ind, CType(job("Indexdatei"), Byte()))
         Assert.Equal(0, CInt(job("Feherhaft")))
         Dim daten As DataTable = Sql("EDOKA_Journale", "select * from import_daten where Import_Jobnr = @p0 order by RecordNo", l.Job)
         Assert.Equal({0, 1, 2}, daten.Rows.Cast(Of DataRow).Select(Function(r) CInt(r("RecordNo"))))
         Assert.Contains(l.Name & "_2.pdf", CStr(daten.Rows(1)("Indexdaten")))
+        Assert.Equal(l.Dokumente(l.Name & "_2.pdf"), CType(daten.Rows(1)("daten"), Byte()))
 
         Assert.False(File.Exists(Eingang & l.Name & ".ind"))
         Assert.Single(Directory.GetFiles(Eingang, l.Name & ".ind.*").Where(Function(f) Text.RegularExpressions.Regex.IsMatch(f, "\.ind\.\d{14}$")))

@@ -94,7 +94,7 @@ Public Class XmlCanonSpTests
 
     ''' <summary>Gespeicherte Bytes als Text (die Speicherroutinen hängen ein Nullbyte an).</summary>
     Private Shared Function Inhalt(ByVal bytes As Object) As String
-        Return Text.Encoding.ASCII.GetString(CType(bytes, Byte())).TrimEnd(ChrW(0), ChrW(10))
+        Return Text.Encoding.ASCII.GetString(CType(bytes, Byte())).TrimEnd(ChrW(10))
     End Function
 
     <Fact>
@@ -182,10 +182,14 @@ Public Class XmlCanonSpTests
         Dim start As Date = Now.AddSeconds(-2)
         Dim name As String = Verarbeiten(3, {
             Zeile(0, "ADD", 1, "100001", 11, "5301", 12, "{0}_1.pdf", 13, "PDF", 17, "EDKB09", 22, id & "1", 27, "SB;9001;Zins", 29, "Zinsanpassung", 30, "0") & vbLf &
-            Zeile(0, "ADD", 1, "100002", 11, "5301", 12, "{0}_2.pdf", 13, "PDF", 17, "EDKB09", 22, id & "2", 27, "SB;9001;Zins", 29, "Zinsanpassung", 30, "0") & vbLf,
+            Zeile(0, "ADD", 1, "100002", 11, "5301", 12, "{0}_2.pdf", 13, "PDF", 17, "EDKB09", 22, id & "2", 27, "SB;9001;Zins", 29, "Zinsanpassung", 30, "1") & vbLf,
             Zeile(0, "ADD", 1, "100001", 11, "5301", 12, "{0}_3.pdf", 13, "PDF", 17, "EDKB09", 22, id & "3", 27, "SB;9002;Geb", 29, "Gebühren", 30, "0") & vbLf &
             Zeile(0, "ADD", 1, "100002", 11, "5301", 12, "{0}_9.pdf", 13, "PDF", 17, "EDKB09", 22, id & "4", 27, "SB;9002;Geb", 29, "Gebühren", 30, "0") & vbLf})
         Assert.Equal({id & "1", id & "2", id & "3"}, Importiert(name).Select(Function(r) CStr(r("dokumentid"))))
+        ' Der Brief an den BL-Kunden (Feld 30) hat die BL-Statusfolge, steht auf ihrem Status vom Typ 3 und hat die Historie bis dorthin.
+        Assert.Equal(3, Sql("EDOKA", "select * from dokument_status where dokumenitid = @p0", id & "2").Rows.Count)
+        Assert.Equal(3, CInt(Sql("EDOKA", "select s.status_bezeichnungnr from dokument d join dokument_status s on s.dokument_statusnr = d.statusnr where d.dokumentid = @p0", id & "2").Rows(0)(0)))
+        Assert.Equal(2, Sql("EDOKA", "select * from statushistory where dokumentid = @p0", id & "2").Rows.Count)
         Dim j As String() = Journal(name)
         Assert.Contains("Datei : " & name & "_9.pdf ist nicht vorhanden", j)
         Assert.Contains("EDKB08: Dok-Import erfolgreich SBNr 9001 Bestaetigt: 2 Importiert: 2", j)
