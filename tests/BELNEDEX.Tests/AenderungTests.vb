@@ -29,32 +29,16 @@ Public Class AenderungTests
     Private Shared Function Verarbeiten(ByVal name As String, ByVal ParamArray zeilen() As String) As DataTable
         Dim ind As String = String.Join(vbLf, zeilen.Select(Function(z) String.Format(z, name))) & vbLf
         Dim datei As String = name & "_" & Guid.NewGuid.ToString("N").Substring(0, 6) & ".ind"
-        Dim evt As String = Path.Combine(Path.GetTempPath(), "edkb08-evt-" & datei)
-        Using p As Process = StartTests.Starten(evt)
-            Try
-                Assert.True(StartTests.Warten(evt, "Event-Handler initialisiert", 60), StartTests.Protokoll(evt))
+        Dim t As DataTable = Nothing
+        StartTests.Ausfuehren(
+            Sub(evt)
                 For Each m As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(ind, name & "_\d+\.pdf")
                     File.WriteAllBytes(Eingang & m.Value, Inhalt(m.Value))
                 Next
                 File.WriteAllText(Eingang & datei, ind)
-                Dim bis As Date = Now.AddSeconds(120)
-                Do
-                    Dim t As DataTable = Sql("EDOKA_Journale", "select e2.* from import_job j join import_eintrag e on e.Import_JobNr = j.Import_JobNr " &
-                        "join import_eintrag e2 on e2.Import_JobNr = j.Import_JobNr where e.Dateiname = @p0 and e.Statustext = 'Start der Verarbeitung' " &
-                        "and j.Ende_TS is not null order by e2.Import_Eintragnr", Eingang & datei)
-                    If t.Rows.Count > 0 Then
-                        p.StandardInput.WriteLine()
-                        Assert.True(p.WaitForExit(30000))
-                        Directory.Delete(evt, True)
-                        Return t
-                    End If
-                    Assert.True(Now < bis, "Job nicht beendet: " & StartTests.Protokoll(evt))
-                    Threading.Thread.Sleep(500)
-                Loop
-            Finally
-                If Not p.HasExited Then p.Kill()
-            End Try
-        End Using
+                t = Sql("EDOKA_Journale", "select * from import_eintrag where Import_JobNr = @p0 order by Import_Eintragnr", StartTests.Jobende(evt, Eingang & datei))
+            End Sub)
+        Return t
     End Function
 
     Private Shared Function Dok(ByVal id As String) As DataRow

@@ -16,31 +16,16 @@ Public Class ImportTests
     ''' <summary>Startet die exe, legt die Dokumente und dann die Indexdatei ab ({0} = Name), wartet auf das Jobende, beendet sie.</summary>
     Private Shared Function Verarbeiten(ByVal anzahlDokumente As Integer, ByVal ParamArray zeilen() As String) As Lauf
         Dim l As New Lauf With {.Name = "t" & Guid.NewGuid.ToString("N").Substring(0, 12)}
-        Dim evt As String = Path.Combine(Path.GetTempPath(), "edkb08-evt-" & l.Name)
-        Using p As Process = StartTests.Starten(evt)
-            Try
-                Assert.True(StartTests.Warten(evt, "Event-Handler initialisiert", 60), StartTests.Protokoll(evt))
+        StartTests.Ausfuehren(
+            Sub(evt)
                 For i As Integer = 1 To anzahlDokumente
                     l.Dokumente(l.Name & "_" & i & ".pdf") = Text.Encoding.ASCII.GetBytes("%PDF-1.4 " & l.Name & " " & i & vbLf)
                     File.WriteAllBytes(Eingang & l.Name & "_" & i & ".pdf", l.Dokumente(l.Name & "_" & i & ".pdf"))
                 Next
                 l.Ind = Text.Encoding.UTF8.GetBytes(String.Join(vbLf, zeilen.Select(Function(z) String.Format(z, l.Name))) & vbLf)
                 File.WriteAllBytes(Eingang & l.Name & ".ind", l.Ind)
-                Dim bis As Date = Now.AddSeconds(120)
-                Do
-                    Dim t As DataTable = Sql("EDOKA_Journale", "select j.Import_JobNr from import_job j join import_eintrag e on e.Import_JobNr = j.Import_JobNr " &
-                        "where e.Dateiname = @p0 and e.Statustext = 'Start der Verarbeitung' and j.Ende_TS is not null", Eingang & l.Name & ".ind")
-                    If t.Rows.Count > 0 Then l.Job = CInt(t.Rows(0)(0)) : Exit Do
-                    Assert.True(Now < bis, "Job nicht beendet: " & StartTests.Protokoll(evt))
-                    Threading.Thread.Sleep(500)
-                Loop
-                p.StandardInput.WriteLine()
-                Assert.True(p.WaitForExit(30000))
-            Finally
-                If Not p.HasExited Then p.Kill()
-            End Try
-        End Using
-        Directory.Delete(evt, True)
+                l.Job = StartTests.Jobende(evt, Eingang & l.Name & ".ind")
+            End Sub)
         Return l
     End Function
 

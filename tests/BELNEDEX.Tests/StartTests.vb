@@ -37,6 +37,39 @@ Public Class StartTests
         Return False
     End Function
 
+    ''' <summary>
+    ''' Startet die exe, wartet, bis sie den Eingangsordner überwacht, führt arbeit (mit dem Protokollordner) aus und
+    ''' beendet sie mit Return. Gibt ihr Ereignisprotokoll zurück.
+    ''' </summary>
+    Public Shared Function Ausfuehren(ByVal arbeit As Action(Of String)) As String
+        Dim evt As String = NeuerOrdner()
+        Using p As Process = Starten(evt)
+            Try
+                Assert.True(Warten(evt, "Event-Handler initialisiert", 60), Protokoll(evt))
+                arbeit(evt)
+                p.StandardInput.WriteLine()
+                Assert.True(p.WaitForExit(30000))
+            Finally
+                If Not p.HasExited Then p.Kill()
+            End Try
+        End Using
+        Dim log As String = Protokoll(evt)
+        Directory.Delete(evt, True)
+        Return log
+    End Function
+
+    ''' <summary>Wartet bis zu 120 s, bis der Job der Indexdatei ind beendet ist oder ein Eintrag zu ihr wie ende lautet; gibt die Jobnummer zurück.</summary>
+    Public Shared Function Jobende(ByVal evt As String, ByVal ind As String, Optional ByVal ende As String = "-") As Integer
+        Dim bis As Date = Now.AddSeconds(120)
+        Do
+            Dim t As DataTable = Sql("EDOKA_Journale", "select e.Import_JobNr from import_eintrag e join import_job j on j.Import_JobNr = e.Import_JobNr where e.Dateiname = @p0 " &
+                "and (e.Statustext = 'Start der Verarbeitung' and j.Ende_TS is not null or e.Statustext like @p1)", ind, ende)
+            If t.Rows.Count > 0 Then Return CInt(t.Rows(0)(0))
+            Assert.True(Now < bis, "Job nicht beendet: " & Protokoll(evt))
+            Threading.Thread.Sleep(500)
+        Loop
+    End Function
+
     Private Shared Sub Mariadb(ByVal sql As String)
         Dim psi As New ProcessStartInfo("mariadb", "--protocol=TCP -h 127.0.0.1 -P 33306 -u edoka -pedoka edoka -e """ & sql & """")
         psi.UseShellExecute = False
@@ -52,20 +85,13 @@ Public Class StartTests
 
     <Fact>
     Public Sub Startet_mit_Parametern_und_endet_mit_Return()
-        Dim evt As String = NeuerOrdner()
-        Using p As Process = Starten(evt)
-            Assert.True(Warten(evt, "Event-Handler initialisiert", 60), Protokoll(evt))
-            p.StandardInput.WriteLine()
-            Assert.True(p.WaitForExit(30000))
-        End Using
-        Dim log As String = Protokoll(evt)
+        Dim log As String = Ausfuehren(Sub(evt) Return)
         Assert.Contains("Start EDKB08", log)
         Assert.Contains("Parameter aus der Datenbank geladen", log)
         Assert.Contains("Überwachtes Verzeichnis: /tmp/edkb08/input/", log)
         Assert.Contains("E-Mail OK: edkb08-ok@bank.example", log)
         Assert.Contains("E-Mail NOK:edkb08-nok@bank.example", log)
         Assert.Contains("EDKB08 gestoppt", log)
-        Directory.Delete(evt, True)
     End Sub
 
     <Fact>

@@ -16,31 +16,17 @@ Public Class XmlCanonSpTests
     ''' der Job der vorigen beendet ist (oder der Eintrag ende geschrieben), beendet die exe. Gibt den Namen {0} zurück.</summary>
     Private Shared Function Verarbeiten(ByVal dokumente As Integer, ByVal inds() As String, Optional ByVal ende As String = "-") As String
         Dim name As String = "x" & Guid.NewGuid.ToString("N").Substring(0, 12)
-        Dim evt As String = Path.Combine(Path.GetTempPath(), "edkb08-evt-" & name)
-        Using p As Process = StartTests.Starten(evt)
-            Try
-                Assert.True(StartTests.Warten(evt, "Event-Handler initialisiert", 60), StartTests.Protokoll(evt))
+        Letztes = StartTests.Ausfuehren(
+            Sub(evt)
                 For i As Integer = 1 To dokumente
                     File.WriteAllText(Eingang & name & "_" & i & ".pdf", "%PDF-1.4 " & name & " " & i & vbLf)
                 Next
                 For i As Integer = 1 To inds.Length
                     File.WriteAllText(Eingang & name & "_" & i & ".ind", String.Format(inds(i - 1), name))
-                    Dim bis As Date = Now.AddSeconds(120)
-                    While Sql("EDOKA_Journale", "select e.Dateiname from import_eintrag e join import_job j on j.Import_JobNr = e.Import_JobNr where e.Dateiname = @p0 " &
-                            "and (e.Statustext = 'Start der Verarbeitung' and j.Ende_TS is not null or e.Statustext like @p1)", Eingang & name & "_" & i & ".ind", ende).Rows.Count = 0
-                        Assert.True(Now < bis, "Nicht fertig: " & StartTests.Protokoll(evt))
-                        Threading.Thread.Sleep(500)
-                    End While
+                    StartTests.Jobende(evt, Eingang & name & "_" & i & ".ind", ende)
                     Threading.Thread.Sleep(1000) ' bis die Überwachung wieder eingeschaltet ist
                 Next
-                p.StandardInput.WriteLine()
-                Assert.True(p.WaitForExit(30000))
-            Finally
-                If Not p.HasExited Then p.Kill()
-            End Try
-        End Using
-        Letztes = StartTests.Protokoll(evt)
-        Directory.Delete(evt, True)
+            End Sub)
         Return name
     End Function
 
