@@ -18,6 +18,7 @@ Public Class EDKB02DMSIL
     Dim Watch_Directory As String
     Dim FileWatch As New System.IO.FileSystemWatcher
     Dim EventStopped As Boolean = False
+    Dim Sperre As New Object
 
     Dim db As New clsdb
 
@@ -122,7 +123,8 @@ Public Class EDKB02DMSIL
 
 
         Catch ex As Exception
-
+            PDebug(ex.Message)
+            send_mail(ex.Message)
         End Try
 
     End Sub
@@ -134,34 +136,40 @@ Public Class EDKB02DMSIL
 
     Public Sub BCKTimer_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles BCK_Timer.Elapsed
 
-        ' Both timers share this one flag, so a BCK run and an archive run never overlap in the
-        ' normal case. A tick that finds the flag set is dropped, not queued, and the next tick
-        ' tries again.
-        If EventStopped = False Then
+        ' Both timers share this one flag, checked and set under one lock, so a BCK run and an
+        ' archive run never overlap. A tick that finds the flag set is dropped, not queued, and the
+        ' next tick tries again. The flag is cleared even when the pass throws.
+        SyncLock Sperre
+            If EventStopped = True Then Exit Sub
+            EventStopped = True
+        End SyncLock
+        Try
             ' The debug field is set only in OnStart. These refreshes therefore change the log
             ' level filter in PDebug, but not whether logging is on.
             Parameters.Loglevel = My.Settings.LogLevel
             Parameters.Debug = My.Settings.Debug
 
-            EventStopped = True
-
             BCK_Verarbeitung()
+        Finally
             EventStopped = False
-        End If
+        End Try
 
     End Sub
 
     Public Sub DokumentTimer_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles Dokument_Timer.Elapsed
 
-        If EventStopped = False Then
+        SyncLock Sperre
+            If EventStopped = True Then Exit Sub
+            EventStopped = True
+        End SyncLock
+        Try
             Parameters.Loglevel = My.Settings.LogLevel
             Parameters.Debug = My.Settings.Debug
 
-            EventStopped = True
-
             Archivierung_Verarbeitung()
+        Finally
             EventStopped = False
-        End If
+        End Try
 
     End Sub
 
@@ -305,91 +313,98 @@ Public Class EDKB02DMSIL
         w.DisplayAlerts = Word.WdAlertLevel.wdAlertsNone
         x.DisplayAlerts = False
 
-        PDebug("Standard verarbeiten")
+        ' Word and Excel are quit even when the pass fails outside the per-row Try.
+        Try
+            PDebug("Standard verarbeiten")
 
-        deleteTempFiles()
+            deleteTempFiles()
 
-        Dim dt As New DataTable
-        Dim ds As New DataTable
+            Dim dt As New DataTable
+            Dim ds As New DataTable
 
-        dt = db.Get_Archivdokumente()
+            dt = db.Get_Archivdokumente()
 
-        For Each Row As DataRow In dt.Rows
+            For Each Row As DataRow In dt.Rows
 
-            Try
+                Try
 
-                ds = db.Get_Dokument(Row("dokumentid"))
+                    ds = db.Get_Dokument(Row("dokumentid"))
 
-                ' Form documents are downloaded here to read their values. Convert_Doc then
-                ' deletes and downloads the same file again to the same path. A missing document
-                ' row throws here and is mailed by the row's Catch.
-                If ds.Rows(0)("dokumenttypnr") = Parameters.ExcelDokTyp Then
-                    '''''''''''''''''''Userform processing ''''''''''''''''''''''''
-                    Dim xl As clsexcel = New clsexcel(Parameters.ExcelCSV)
-                    xl.Connectionstring = Parameters.Connectionstring_EDOKA
-                    xl.dokumenttypnr = Parameters.ExcelDokTyp
-                    xl.CSVPath = Parameters.ExcelCSV
+                    ' Form documents are downloaded here to read their values. Convert_Doc then
+                    ' deletes and downloads the same file again to the same path. A missing document
+                    ' row throws here and is mailed by the row's Catch.
+                    If ds.Rows(0)("dokumenttypnr") = Parameters.ExcelDokTyp Then
+                        '''''''''''''''''''Userform processing ''''''''''''''''''''''''
+                        Dim xl As clsexcel = New clsexcel(Parameters.ExcelCSV)
+                        xl.Connectionstring = Parameters.Connectionstring_EDOKA
+                        xl.dokumenttypnr = Parameters.ExcelDokTyp
+                        xl.CSVPath = Parameters.ExcelCSV
 
 
-                    mimetype = GetDocType(ds.Rows(0)("dokumentname"))
-                    PDebug(mimetype, 2)
+                        mimetype = GetDocType(ds.Rows(0)("dokumentname"))
+                        PDebug(mimetype, 2)
 
-                    Dim dfile As String = Parameters.TempDirOffice + "\" + Row("dokumentid") + "." + mimetype
-                    If File.Exists(dfile) Then
-                        File.Delete(dfile)
-                        System.Threading.Thread.Sleep(500)
-                    End If
-
-                    db.Get_From_DB(Row("dokumentid"), dfile)
-
-                    ''''''''''''''''''''''''''''''''''''''''''''''''''''''''
-
-                    xl.Excelfile = dfile
-                    xl.Get_Excel_Values(Row("dokumentid"))
-                End If
-
-                Dim Docfile As String = Convert_Doc(Row("dokumentid"))
-
-                ' When Convert_Doc fails it returns Nothing, and in VB Nothing = "" is true. Such
-                ' a row is then skipped; the failure appears only in the log, no mail is sent.
-                If Docfile <> "" Then
-
-                    PDebug("Base-64 Convert", 2)
-                    Base64_File = ConvertFileToBase64(Docfile)
-                    JsonString = ""
-
-                    PDebug("Create OnBase-Daten", 2)
-                    Create_OnBase_Datastream(Row("dokumentid"))
-                    If JsonString <> "" Then
-                        PDebug(JsonString, 3)
-
-                        If Transfer_Onbase(Row("dokumentid")) = True Then
-
-                            If updateedoka = True Then
-
-                                PDebug("Update EDOKA-Datenbank", 2)
-                                Dim Status As Integer = update_status(Row("dokumentid"))
-
-                                db.update_dokument(Status, Row("dokumentid"))
-                            End If
-                        Else
-                            send_mail("Dokument nicht nach OnBase übergeben: " + Row("dokumentid"))
+                        Dim dfile As String = Parameters.TempDirOffice + "\" + Row("dokumentid") + "." + mimetype
+                        If File.Exists(dfile) Then
+                            File.Delete(dfile)
+                            System.Threading.Thread.Sleep(500)
                         End If
 
+                        db.Get_From_DB(Row("dokumentid"), dfile)
 
+                        ''''''''''''''''''''''''''''''''''''''''''''''''''''''''
+
+                        xl.Excelfile = dfile
+                        xl.Get_Excel_Values(Row("dokumentid"))
                     End If
 
-                End If
-            Catch ex As Exception
+                    Dim Docfile As String = Convert_Doc(Row("dokumentid"))
 
-                send_mail(ex.Message)
-            End Try
+                    ' When Convert_Doc fails it returns Nothing, and in VB Nothing = "" is true. Such
+                    ' a row is then skipped; the failure appears only in the log, no mail is sent.
+                    If Docfile <> "" Then
+
+                        PDebug("Base-64 Convert", 2)
+                        Base64_File = ConvertFileToBase64(Docfile)
+                        JsonString = ""
+
+                        PDebug("Create OnBase-Daten", 2)
+                        Create_OnBase_Datastream(Row("dokumentid"))
+                        If JsonString <> "" Then
+                            PDebug(JsonString, 3)
+
+                            If Transfer_Onbase(Row("dokumentid")) = True Then
+
+                                If updateedoka = True Then
+
+                                    PDebug("Update EDOKA-Datenbank", 2)
+                                    Dim Status As Integer = update_status(Row("dokumentid"))
+
+                                    db.update_dokument(Status, Row("dokumentid"))
+                                End If
+                            Else
+                                send_mail("Dokument nicht nach OnBase übergeben: " + Row("dokumentid"))
+                            End If
 
 
-        Next
+                        End If
 
-        w.Quit(SaveChanges:=False)
-        x.Quit()
+                    End If
+                Catch ex As Exception
+
+                    send_mail(ex.Message)
+                End Try
+
+
+            Next
+
+        Catch ex As Exception
+            PDebug(ex.Message)
+            send_mail(ex.Message)
+        Finally
+            w.Quit(SaveChanges:=False)
+            x.Quit()
+        End Try
 
         Try
 
@@ -611,6 +626,7 @@ Public Class EDKB02DMSIL
 
             End If
             PDebug("Ende Transfer OnBase")
+            Return True
 
         Catch
             Return False
@@ -848,6 +864,13 @@ Public Class EDKB02DMSIL
         Catch ex As Exception
             PDebug("Fehler::Convert Word: " & ex.Message)
             '''' RESET ''''
+            ' The guard stays off for the new instance, and the old one is quit and released.
+            WordTimer.Enabled = False
+            Try
+                w.Quit(SaveChanges:=False)
+                System.Runtime.InteropServices.Marshal.ReleaseComObject(w)
+            Catch
+            End Try
             Try
                 w = Nothing
             Catch
@@ -897,6 +920,13 @@ Public Class EDKB02DMSIL
         Catch ex As Exception
             PDebug("Fehler::Convert Excel: " & ex.Message)
             '''' RESET ''''
+            ' The guard stays off for the new instance, and the old one is quit and released.
+            ExcelTimer.Enabled = False
+            Try
+                x.Quit()
+                System.Runtime.InteropServices.Marshal.ReleaseComObject(x)
+            Catch
+            End Try
             Try
                 ' A fresh instance is created so the remaining rows of this pass can still
                 ' convert. The Quit at the end of the pass then applies to this new instance.
@@ -942,9 +972,10 @@ Public Class EDKB02DMSIL
                         ' VB WriteLine writes the string in double quotes. The timestamp format
                         ' "u" does not convert to UTC.
                         WriteLine(1, istring)
-                        FileClose(1)
                     End If
                 Catch
+                Finally
+                    FileClose(1)
                 End Try
             End If
 

@@ -60,14 +60,15 @@ Public Class clsdb
             Console.WriteLine(istring)
             If Logfile <> "" Then
                 Try
-                    ' File number 1 is fixed, so the file is opened and closed on every call. VB
-                    ' WriteLine writes the string enclosed in double quotes. Any file error is
-                    ' swallowed and the line then appears only on the console.
+                    ' File number 1 is fixed, so the file is opened and closed on every call, also
+                    ' after a failed write. VB WriteLine writes the string enclosed in double quotes.
+                    ' Any file error is swallowed and the line then appears only on the console.
                     FileOpen(1, Logfile, OpenMode.Append)
                     WriteLine(1, istring)
-                    FileClose(1)
                 Catch
                     ' Pruefen ob zB. Netzwerk nicht da ist
+                Finally
+                    FileClose(1)
                 End Try
             End If
         End If
@@ -108,7 +109,7 @@ Public Class clsdb
 
     ''' <summary>
     ''' Returns the first column of the first row as text, or "" when there is no row. Any
-    ''' exception, including CStr on a DBNull value, makes it return Nothing without a log entry.
+    ''' exception, including CStr on a DBNull value, goes to PDebug and makes it return Nothing.
     ''' </summary>
     Public Function Get_DokType(ByVal dokumentid As String) As String
         Dim connection As SqlConnection = New SqlConnection(Connectionstring)
@@ -132,6 +133,7 @@ Public Class clsdb
                 Exit Function
             End If
         Catch ex As Exception
+            PDebug("Fehler:Get_DokType: " + ex.Message)
         End Try
     End Function
 
@@ -249,6 +251,7 @@ Public Class clsdb
                 ' Fill runs the procedure even though no result is read here.
                 da.Fill(ds)
             Catch ex As Exception
+                PDebug("Fehler:insert_history_status: " + ex.Message)
             End Try
         Catch ex As Exception
             Threading.Thread.Sleep(1000)
@@ -273,6 +276,7 @@ Public Class clsdb
             Try
                 da.Fill(ds)
             Catch ex As Exception
+                PDebug("Fehler:update_dokument: " + ex.Message)
             End Try
         Catch ex As Exception
             Threading.Thread.Sleep(1000)
@@ -345,11 +349,12 @@ Public Class clsdb
         Dim CmdBuild As SqlCommandBuilder = New SqlCommandBuilder(DataCmd)
         Dim DocsDataSet As DataSet = New DataSet()
         Dim BinaryFileData As Byte()
+        Dim OutFile As System.IO.FileStream = Nothing
 
         Try
             DBConn.ConnectionString = Connectionstring
             ' Fill would open the connection itself. Opening it here keeps it open until Close
-            ' below.
+            ' in Finally.
             DBConn.Open()
             DataCmd.Fill(DocsDataSet, "docs")
             ' Column index 1 depends on the column order of doks, because the query selects *.
@@ -357,16 +362,16 @@ Public Class clsdb
             BinaryFileData = CType(DocsDataSet.Tables(0).Rows(0).Item(1), Byte())
             Dim FileLength As Long
             FileLength = BinaryFileData.Length
-            Dim OutFile As System.IO.FileStream
-            OutFile = New System.IO.FileStream(sDokumentName, System.IO.FileMode.OpenOrCreate, System.IO.FileAccess.Write)
+            OutFile = New System.IO.FileStream(sDokumentName, System.IO.FileMode.Create, System.IO.FileAccess.Write)
             OutFile.Write(BinaryFileData, 0, CInt(FileLength))
-            OutFile.Close()
         Catch ex As Exception
             Return False
+        Finally
+            If OutFile IsNot Nothing Then OutFile.Close()
+            DBConn.Close()
         End Try
         DocsDataSet = Nothing
         DataCmd = Nothing
-        DBConn.Close()
         DBConn = Nothing
         Get_From_DB = True
     End Function

@@ -87,6 +87,19 @@ Public Class BckTests
             Assert.True(File.Exists(Path.Combine(TestDienst.My_Settings.TempDir, id & ".json")))
         Next
         Assert.Equal(vorher, OnBaseProbe.AnzahlAbgelegt())
+        Assert.Equal(103, OnBaseProbe.Statusnr(BCK1))
+    End Sub
+
+    <Fact>
+    Public Sub Fehler_ausserhalb_der_Zeilen_im_Archivlauf_gibt_die_Timer_wieder_frei()
+        Zuruecksetzen()
+        Dim d As TestDienst = TestDienst.Starten()
+        ' the temp cleanup at the start of the archive pass fails
+        Directory.Delete(TestDienst.My_Settings.TempDirOffice)
+        d.DokumentTimer_Elapsed(Nothing, Nothing)
+        Directory.CreateDirectory(TestDienst.My_Settings.TempDirOffice)
+        d.BCKTimer_Elapsed(Nothing, Nothing)
+        Assert.Equal(1, OnBaseProbe.Journal(BCK1).Rows.Count)
     End Sub
 
     <Fact>

@@ -18,6 +18,7 @@ Public Class DatenbankTests
         Call New Random(7).NextBytes(inhalt)
         OnBaseProbe.SqlAusfuehren("insert into doks (dokumentid, dokument) values (@p0, @p1)", id, inhalt)
         Dim datei As String = Path.GetTempFileName()
+        File.WriteAllBytes(datei, New Byte(300000) {})   ' an older, longer file at the same path
         Assert.True(db.Get_From_DB(id, datei))
         Assert.Equal(inhalt, File.ReadAllBytes(datei))
     End Sub
@@ -38,5 +39,15 @@ Public Class DatenbankTests
         Dim ex As Exception = Assert.ThrowsAny(Of Exception)(Sub() db.Get_Status("X"))
         Assert.StartsWith("Dokumenterstellung::Generic_Select::dbo.SP_Dokumentstatus_statushandling_Select::Error occured.", ex.Message)
         Assert.IsType(Of SqlClient.SqlException)(ex.InnerException)
+    End Sub
+
+    <Fact>
+    Public Sub Fehler_beim_Status_nachfuehren_wird_geloggt()
+        Dim db As clsdb = OnBaseProbe.Db()
+        db.Connectionstring = TestDienst.My_Settings.Connectionstring_Journale
+        db.Debug = True
+        db.Logfile = Path.GetTempFileName()
+        db.update_dokument(403, "X")
+        Assert.Contains("Fehler:update_dokument: ", File.ReadAllText(db.Logfile))
     End Sub
 End Class
