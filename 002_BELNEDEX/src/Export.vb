@@ -70,8 +70,11 @@ Public Class Export
         For i = 0 To dt.Rows.Count - 1
             For j = 0 To dt.Columns.Count - 1
                 Try
-                    ' CStr throws on DBNull, so null fields are written as empty.
-                    tmpstr = tmpstr & CStr(dt.Rows(i).Item(j)) & ";"
+                    ' CStr throws on DBNull, so null fields are written as empty. A value with ";", a
+                    ' quote or a line break is enclosed in double quotes, its quotes doubled.
+                    Dim wert As String = CStr(dt.Rows(i).Item(j))
+                    If wert.IndexOfAny(New Char() {";"c, """"c, ControlChars.Cr, ControlChars.Lf}) >= 0 Then wert = """" & wert.Replace("""", """""") & """"
+                    tmpstr = tmpstr & wert & ";"
                 Catch
                     tmpstr = tmpstr & ";"
                 End Try

@@ -94,6 +94,8 @@ Module Main
                 Journal.Insert_Journal("", "", "", ff.FullName, "", "Start der Verarbeitung", "", "")
                 PrintOut("File-Nr " & fc & ": " & ff.FullName)
                 Indexparser.IndexFileName = ff.FullName
+                ' A file that cannot be read counts no records.
+                indexdata = New DataTable
                 If Indexparser.getindexdata() Then
                     ' grob prüfen ob Herkunftsapplikation verfügbar
 
@@ -141,7 +143,8 @@ Module Main
                 Send_DTO(Journal.Print_Log(Herkunftsapplikation.Rows(0).Item(0), Herkunftsapplikation.Rows(0).Item(1), Herkunftsapplikation.Rows(0).Item("outputformat")))
             End If
 
-        Catch
+        Catch ex As Exception
+            PrintOut("Fehler beim Erstellen der Logdatei: " & ex.Message, EventLogEntryType.Error)
         End Try
 
 
@@ -150,7 +153,7 @@ Module Main
     ''' <summary>
     ''' Column 3 of the application row is a command template with %1 replaced by the report path.
     ''' It is written to dtotransfer.cmd in TempPfad, run hidden, and waited for. Each call
-    ''' overwrites that command file, and errors are swallowed.
+    ''' overwrites that command file, and errors go to the event log.
     ''' </summary>
     Private Sub Send_DTO(ByVal filename As String)
         Try
@@ -164,8 +167,8 @@ Module Main
             datei2.Close()
             Shell(Params.TempPfad & "dtotransfer.cmd", vbHide, True)
 
-        Catch
-
+        Catch ex As Exception
+            PrintOut("Fehler beim DTO-Transfer: " & ex.Message, EventLogEntryType.Error)
         End Try
     End Sub
 

@@ -48,7 +48,10 @@ Partial Public Class clsCheckandImport
                         Check_Partnerzuordnung = True
                         GoTo ende_checkpartner
                     End With
-                Catch
+                Catch ex As Exception
+                    Fehler = 3
+                    Journal.Insert_Journal(datarow, IndexData.Rows(datarow).Item(1), "", "", Fehler, "Partnerzuordnung Partner: " + IndexData.Rows(datarow).Item(1) + " konnte nicht geprüft werden. " + ex.Message, "", "")
+                    GoTo ende_checkpartner
                 Finally
                     ' Finally also runs when a GoTo leaves the Try block, so the partner object is
                     ' disposed on every exit path.
@@ -150,7 +153,10 @@ ernoch0:    'Auf 12 Stellen mit 0 auffüllen
                 IndexData.Rows(datarow).Item(1) = (tmpNrpar00)
                 Check_Partnerzuordnung = True
                 GoTo ende_checkpartner
-            Catch
+            Catch ex As Exception
+                Fehler = 4
+                Journal.Insert_Journal(datarow, "", "", "", Fehler, "Partnerzuordnung über VV-NR: " + IndexData.Rows(datarow).Item(2) + " konnte nicht geprüft werden. " + ex.Message, "", "")
+                GoTo ende_checkpartner
             Finally
                 clsVV_.Dispose()
             End Try
@@ -237,7 +243,8 @@ ernoch0:    'Auf 12 Stellen mit 0 auffüllen
             Catch ex As Exception
                 ' After this entry the code falls through to the column 4 check with the result
                 ' still False.
-                Journal.Insert_Journal(datarow, "", "", "", Fehler, "Partnerzuordung über BarcodeID: " + IndexData.Rows(datarow).Item(3) + " Dokument in EDOKA nicht vorhanden." + ex.Message, "", "")
+                Fehler = 5
+                Journal.Insert_Journal(datarow, "", "", "", Fehler, "Partnerzuordung über BarcodeID: " + IndexData.Rows(datarow).Item(3) + " konnte nicht geprüft werden. " + ex.Message, "", "")
             Finally
                 clsDokument_.Dispose()
             End Try

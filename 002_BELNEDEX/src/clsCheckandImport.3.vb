@@ -74,11 +74,12 @@ Partial Public Class clsCheckandImport
 
         Catch ex As Exception
 
-            Journal.Insert_Journal(datarow, partnerclass.iNRPAR00.Value.ToString, "", IndexData.Rows(datarow)(12), "0", "EDOKA-Partner nicht eröffnet." + ex.Message, "", "")
+            Journal.Insert_Journal(datarow, If(partnerclass.iNRPAR00.IsNull, "", partnerclass.iNRPAR00.Value.ToString), "", IndexData.Rows(datarow)(12), "0", "EDOKA-Partner nicht eröffnet." + ex.Message, "", "")
 
             Return False
 
         Finally
+            conn_edoka.CloseConnection(True)
             mykeytabelle.Dispose()
             partnerclass.Dispose()
         End Try
@@ -86,8 +87,8 @@ Partial Public Class clsCheckandImport
 
     End Function
     ''' <summary>
-    ''' Checks run in this order: file format, file existence, document type. The first failure sets
-    ''' Fehler, writes a journal entry and returns False.
+    ''' Checks run in this order: file format, file existence, document type, archive reference. The
+    ''' first failure sets Fehler, writes a journal entry and returns False.
     ''' </summary>
     Private Function Check_Dokumentdaten(ByVal datarow As Integer) As Boolean
 
@@ -133,10 +134,10 @@ Partial Public Class clsCheckandImport
                         Journal.Insert_Journal(datarow, "", "", "", Fehler, "Dokumenttyp: " + IndexData.Rows(datarow)(11) + " ist nicht definiert.", "", "")
                         Return False
                     Else
-                        Return True
+                        Check_Dokumentdaten = True
                     End If
                 Else
-                    Return True
+                    Check_Dokumentdaten = True
                 End If
 
             Catch ex As Exception
@@ -152,7 +153,7 @@ Partial Public Class clsCheckandImport
                 mydt.Dispose()
             End Try
         Else
-            Return True
+            Check_Dokumentdaten = True
         End If
 
 

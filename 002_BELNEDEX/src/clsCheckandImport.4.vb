@@ -5,8 +5,8 @@ Partial Public Class clsCheckandImport
 
     ''' <summary>
     ''' Imports one IndexData row and returns True on success. Barcode rows update an existing
-    ''' record and return early. All other rows create a new record; on that path the function only
-    ''' returns False early, otherwise it runs to the end.
+    ''' record and return early. All other rows create a new record and return True once it and its
+    ''' file are stored.
     ''' </summary>
     Private Function Import_Dokument(ByVal datarow As Integer) As Boolean
 
@@ -23,7 +23,7 @@ Partial Public Class clsCheckandImport
             ImportPraefix = "EDKIMP"
             ImportPraefix_Canon_Nr = 0
             ' Only a 16-character barcode value is turned directly into an OFFEDK id; other
-            ' lengths are looked up. A failed lookup leaves Dokumentid unchanged.
+            ' lengths are looked up. A failed lookup clears Dokumentid and reaches the caller.
             If Len(IndexData.Rows(datarow)(3)) = 16 Then
                 Dokumentid = "OFFEDK" + Trim(IndexData.Rows(datarow)(3))
 
@@ -32,7 +32,8 @@ Partial Public Class clsCheckandImport
                 Try
                     Dokumentid = get_bcdokumentid(IndexData.Rows(datarow)(3))
                 Catch
-
+                    Dokumentid = ""
+                    Throw
                 End Try
 
             End If
@@ -152,11 +153,13 @@ Partial Public Class clsCheckandImport
 
                     End Try
 
-                    MFDOK.Insert()
-
-                    ' Not wrapped in Try, unlike the other closes, so a failure here reaches the
-                    ' caller.
-                    conn_edoka.CloseConnection(True)
+                    ' The close is not wrapped in Try/Catch, unlike the other closes, so a failure
+                    ' here reaches the caller; it also runs when the insert fails.
+                    Try
+                        MFDOK.Insert()
+                    Finally
+                        conn_edoka.CloseConnection(True)
+                    End Try
 
                     ' With no BL scan value the BL dossier flag is left unchanged and the import
                     ' still counts as successful.
@@ -435,10 +438,11 @@ Partial Public Class clsCheckandImport
                 rs_DOK_Neueinträearchivieren.sColdschema = CStr(ColdDaten.Rows(0)(1))
                 conn_edoka.OpenConnection()
                 rs_DOK_Neueinträearchivieren.Update()
-                conn_edoka.CloseConnection(True)
 
             Catch
 
+            Finally
+                conn_edoka.CloseConnection(True)
             End Try
 
             Update_FANummer(datarow)
@@ -475,9 +479,9 @@ Partial Public Class clsCheckandImport
                 rs_DOK_Neueinträearchivieren.iStatusnr = Dokumentstatus_erstellen_und_Status_Setzen(datarow, True, 0)
             End If
 
-            ' If the row is not ready for input archiving, the file is stored under Dokumentid and
-            ' a failure returns False. Otherwise it is stored under ImportPraefix plus the last 16
-            ' characters of Dokumentid, and the ready flag is cleared.
+            ' If the row is not ready for input archiving, the file is stored under Dokumentid.
+            ' Otherwise it is stored under ImportPraefix plus the last 16 characters of Dokumentid,
+            ' and the ready flag is cleared. A failure to store returns False.
             If Status_Bereit_Zur_Eingangsarchivierung = False Then
                 If Dokument_in_DB_Sichern(Dokumentid, datarow, False) = False Then
                     Return False
@@ -485,11 +489,11 @@ Partial Public Class clsCheckandImport
             Else
                 If Canon_Herkunft(Herkunftsapplikation.Rows(0)(1)) = True Then
                     ' Canon sources also append CurrentTS to the storage key.
-                    Dokument_in_DB_Sichern(ImportPraefix + Microsoft.VisualBasic.Right(Dokumentid, 16) + CurrentTS, datarow, True)
+                    If Dokument_in_DB_Sichern(ImportPraefix + Microsoft.VisualBasic.Right(Dokumentid, 16) + CurrentTS, datarow, True) = False Then Return False
                     rs_DOK_Neueinträearchivieren.bBereit_zur_archivierung = False
                     insert_fa_bcimport(Dokumentid, datarow, IndexData.Rows(datarow)(13))
                 Else
-                    Dokument_in_DB_Sichern(ImportPraefix + Microsoft.VisualBasic.Right(Dokumentid, 16), datarow, True)
+                    If Dokument_in_DB_Sichern(ImportPraefix + Microsoft.VisualBasic.Right(Dokumentid, 16), datarow, True) = False Then Return False
                     rs_DOK_Neueinträearchivieren.bBereit_zur_archivierung = False
                     insert_fa_bcimport(Dokumentid, datarow, IndexData.Rows(datarow)(13))
                 End If
@@ -499,6 +503,7 @@ Partial Public Class clsCheckandImport
             conn_edoka.OpenConnection()
             rs_DOK_Neueinträearchivieren.Update()
             conn_edoka.CloseConnection(True)
+            Return True
 
         Else
             'Dokumenttyp nicht vorhanden

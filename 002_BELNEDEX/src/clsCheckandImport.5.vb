@@ -218,8 +218,6 @@ Partial Class clsCheckandImport
 
             sqlcmd.ExecuteNonQuery()
 
-            conn_edoka.CloseConnection(True)
-
             ' The result goes into Globals.ImportPraefix instead of being returned. On failure the
             ' error is only logged, and the prefix keeps its previous value.
             Globals.ImportPraefix = sqlcmd.Parameters("@wert").Value
@@ -230,6 +228,7 @@ Partial Class clsCheckandImport
 
         Finally
 
+            conn_edoka.CloseConnection(True)
             sqlcmd.Dispose()
             ds.Dispose()
             data_praefix.Dispose()
@@ -512,8 +511,6 @@ Partial Class clsCheckandImport
 
             sqlcmd.ExecuteNonQuery()
 
-            conn_edoka.CloseConnection(True)
-
             ' A zero output means no document type is mapped for this source type and application.
             ' Fehler 116 is journalled and 0 is returned.
             If sqlcmd.Parameters("@edokadokumenttyp").Value = 0 Then
@@ -542,6 +539,7 @@ Partial Class clsCheckandImport
 
         Finally
 
+            conn_edoka.CloseConnection(True)
             sqlcmd.Dispose()
             ds.Dispose()
             data_praefix.Dispose()

@@ -103,11 +103,12 @@ DataRowVersion.Proposed, wert))
             Try
                 If Not IndexData.Rows(datarow)(i) = "" Then
                     Dim pattern As String = IndexData.Rows(datarow)(i)
-                    ' A value with no ";" or with ";" at position 0 gets the column name as its
-                    ' label. A value that already reads "label;value" is stored unchanged.
+                    ' A value with no ";" or with ";" at position 0 gets the column name, with "_"
+                    ' as " ", as its label. A value that already reads "label;value" is stored
+                    ' unchanged.
                     If pattern.IndexOf(";") < 1 Then
-                        IndexData.Columns(i).ColumnName.Replace("_", " ")
-                        pattern = IndexData.Columns(i).ColumnName & ";" & IndexData.Rows(datarow)(i)
+                        pattern = IndexData.Columns(i).ColumnName.Replace("_", " ")
+                        pattern = pattern & ";" & IndexData.Rows(datarow)(i)
                         ' The field number follows the column index. For example, column 26 gives
                         ' -90006 and column 25 gives -90005.
                         Call Dokumentwert_Sichern(pattern, -90005 - (i - 25))
@@ -135,7 +136,7 @@ DataRowVersion.Proposed, wert))
         If Not IndexData.Rows(datarow)(22) = "" Then
             Call Dokumentwert_Sichern("Person_Name_Kunde;" & IndexData.Rows(datarow)(22), -90006)
         End If
-        If Not IndexData.Rows(datarow)(24) = "" Then
+        If Not IndexData.Rows(datarow)(23) = "" Then
             Call Dokumentwert_Sichern("AVQ_AUTH_EXTL_REF;" & IndexData.Rows(datarow)(23), -90007)
         End If
         If Not IndexData.Rows(datarow)(26) = "" Then
@@ -153,8 +154,8 @@ DataRowVersion.Proposed, wert))
                 If Not IndexData.Rows(datarow)(i) = "" Then
                     Dim pattern As String = IndexData.Rows(datarow)(i)
                     If pattern.IndexOf(";") < 1 Then
-                        IndexData.Columns(i).ColumnName.Replace("_", " ")
-                        pattern = IndexData.Columns(i).ColumnName & ";" & IndexData.Rows(datarow)(i)
+                        pattern = IndexData.Columns(i).ColumnName.Replace("_", " ")
+                        pattern = pattern & ";" & IndexData.Rows(datarow)(i)
                         ' For example, column 29 gives -90008.
                         Call Dokumentwert_Sichern(pattern, -90007 - (i - 28))
                     Else
@@ -212,7 +213,7 @@ DataRowVersion.Proposed, wert))
             Dim isQRCode As Boolean = False
             ' A missing qrcode column or an unreadable value counts as no QR code.
             Try
-                isQRCode = Not (IndexData.Rows(0)("qrcode") = "")
+                isQRCode = Not (IndexData.Rows(datarow)("qrcode") = "")
             Catch ex As Exception
                 isQRCode = False
             End Try

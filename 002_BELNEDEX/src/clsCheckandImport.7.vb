@@ -29,8 +29,8 @@ Partial Public Class clsCheckandImport
             Finally
                 sqlcmdDeleteDokument.Dispose()
                 conn_edoka.CloseConnection(True)
-                Journal.Insert_Journal(datarow, IndexData.Rows(datarow)(1), "", IndexData.Rows(datarow)(12), "0", "Dokument gelöscht.", dokumentid, "")
             End Try
+            Journal.Insert_Journal(datarow, IndexData.Rows(datarow)(1), "", IndexData.Rows(datarow)(12), "0", "Dokument gelöscht.", dokumentid, "")
             Return True
         Else
             ' get_status also returns 0 when its own query fails, so a database error there ends
@@ -66,16 +66,17 @@ Partial Public Class clsCheckandImport
                 Finally
                     sqlcmdDeleteDokument.Dispose()
                     conn_edoka.CloseConnection(True)
-                    Dim dt As DataTable
-                    ' With aufheben and reaktivieren both False, this only reads the index rows
-                    ' and never writes a status. The rows are then used to queue "Alt" updates for
-                    ' the archive copies.
-                    dt = get_coldindex_and_statusnr(dokumentid, False, False)
-                    insert_coldupdate_status(dt, dokumentid, "Alt")
-                    dt.Dispose()
-                    Journal.Insert_Journal(datarow, IndexData.Rows(datarow)(1), "", IndexData.Rows(datarow)(12), "0", "Dokument gelöscht.", dokumentid, "")
                 End Try
+                Dim dt As DataTable
+                ' With aufheben and reaktivieren both False, this only reads the index rows
+                ' and never writes a status. The rows are then used to queue "Alt" updates for
+                ' the archive copies, once the document is deleted.
+                dt = get_coldindex_and_statusnr(dokumentid, False, False)
+                insert_coldupdate_status(dt, dokumentid, "Alt")
+                dt.Dispose()
+                Journal.Insert_Journal(datarow, IndexData.Rows(datarow)(1), "", IndexData.Rows(datarow)(12), "0", "Dokument gelöscht.", dokumentid, "")
             End If
+            Return True
         End If
     End Function
 
@@ -92,7 +93,6 @@ Partial Public Class clsCheckandImport
         Try
             conn_edoka.OpenConnection()
             findcmd.ExecuteNonQuery()
-            conn_edoka.CloseConnection(True)
             ' The result is the @aufheben output, not @status. Dokument_Loeschen branches on -3,
             ' -2 and 0 of this value.
             Return findcmd.Parameters("@aufheben").Value
@@ -100,6 +100,7 @@ Partial Public Class clsCheckandImport
             PrintOut("clsCheckandImport.get_status()" & ex.Message, EventLogEntryType.Error)
             Return 0
         Finally
+            conn_edoka.CloseConnection(True)
             findcmd.Dispose()
             da.Dispose()
             dt.Dispose()
@@ -223,11 +224,13 @@ Partial Public Class clsCheckandImport
     End Function
 
     Private Function Update_Dokumentwerte(ByVal datarow As Integer) As Boolean
-        dokumentwerte_update(datarow)
-        Journal.Insert_Journal(datarow, IndexData.Rows(datarow)(1), IndexData.Rows(datarow)(11), IndexData.Rows(datarow)(12), "0", "Update Dokumentwerte", Dokumentid, "")
+        If dokumentwerte_update(datarow) Then Journal.Insert_Journal(datarow, IndexData.Rows(datarow)(1), IndexData.Rows(datarow)(11), IndexData.Rows(datarow)(12), "0", "Update Dokumentwerte", Dokumentid, "")
     End Function
 
-    Private Sub dokumentwerte_update(ByVal datarow As Integer)
+    ''' <summary>
+    ''' False, with the error journaled, when the document or one of its values cannot be written.
+    ''' </summary>
+    Private Function dokumentwerte_update(ByVal datarow As Integer) As Boolean
         Try
             Dim dokclass As New edokadb.clsDokument
             dokclass.cpMainConnectionProvider = conn_edoka
@@ -294,10 +297,14 @@ Partial Public Class clsCheckandImport
                     If IndexData.Rows(datarow)(i) <> "" Then Dokumentwert_Sichern(IndexData.Rows(datarow)(i), -90005 - (i - 25))
                 Catch : End Try
             Next
+            Return True
 
-        Catch
+        Catch ex As Exception
+            Fehler = -17
+            Journal.Insert_Journal(datarow, IndexData.Rows(datarow)(1), IndexData.Rows(datarow)(11), IndexData.Rows(datarow)(12), "-17", "Fehler beim Update der Dokumentwerte: " + ex.Message, Dokumentid, "")
+            Return False
         End Try
-    End Sub
+    End Function
 
     Private Function Replace_Dokument(ByVal datarow As Integer) As Integer
         Dim status As Integer = ist_archiviert(Dokumentid)

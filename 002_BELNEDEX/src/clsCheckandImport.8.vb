@@ -205,8 +205,11 @@ Partial Public Class clsCheckandImport
                 ' The connection is opened and closed around each insert, not held for the whole
                 ' table.
                 Globals.conn_edoka.OpenConnection()
-                dokumentcoldindexwert.Insert()
-                Globals.conn_edoka.CloseConnection(True)
+                Try
+                    dokumentcoldindexwert.Insert()
+                Finally
+                    Globals.conn_edoka.CloseConnection(True)
+                End Try
 
             End If
         Next
@@ -231,9 +234,9 @@ Partial Public Class clsCheckandImport
 
             Globals.conn_edoka.OpenConnection()
             update_formularnr_cmd.ExecuteNonQuery()
-            Globals.conn_edoka.CloseConnection(True)
 
         Finally
+            Globals.conn_edoka.CloseConnection(True)
             update_formularnr_cmd.Dispose()
         End Try
     End Sub
@@ -291,7 +294,6 @@ Partial Public Class clsCheckandImport
         Try
             Globals.conn_edoka.OpenConnection()
             dokument_cmd.ExecuteNonQuery()
-            Globals.conn_edoka.CloseConnection(True)
 
             ' An empty output means no match was found (error 200), and "-16" means several
             ' matches (error 201). Both cases are logged in the journal with column 12 of the
@@ -315,6 +317,7 @@ Partial Public Class clsCheckandImport
             Globals.PrintOut("clsCheckandImport.get_edoka_dokument()" & ex.Message, EventLogEntryType.Error)
             Return False
         Finally
+            Globals.conn_edoka.CloseConnection(True)
             dokument_cmd.Dispose()
             dokument_adapter.Dispose()
             dokument_ds.Dispose()
@@ -352,11 +355,10 @@ Partial Public Class clsCheckandImport
         BlobFile = ""
 
         FileOpen(15, Globals.Params.TempPfad & BlobFile2, OpenMode.Input)
-        ' Input reads fields split at commas and line ends. The separators are not added back when
-        ' the fields are joined.
+        ' The file is read line by line, and each line end is added back.
         While Not EOF(15)
-            Input(15, Dummy)
-            BlobFile = BlobFile & Dummy
+            Dummy = LineInput(15)
+            BlobFile = BlobFile & Dummy & vbNewLine
         End While
         FileClose(15)
 
@@ -381,7 +383,7 @@ Partial Public Class clsCheckandImport
 
             import_ds = New System.Data.DataSet
             ' If the input file cannot be opened, the exception goes to the outer Catch. There it
-            ' is swallowed, and nothing is logged or saved.
+            ' is logged, and nothing is saved.
             Dim stream As FileStream = New FileStream(CStr(Globals.Params.Inputverzeichnis + IndexData.Rows(datarow_nr).Item("Dateiname")), FileMode.Open, FileAccess.Read)
             ReDim blob(stream.Length - 1)
             Try
@@ -413,7 +415,8 @@ Partial Public Class clsCheckandImport
             dataadapter = Nothing
             cnn.Close()
             cnn = Nothing
-        Catch
+        Catch ex As Exception
+            Globals.PrintOut("clsCheckandImport.Save_ImportDaten()" & ex.Message, EventLogEntryType.Error)
         End Try
     End Sub
 

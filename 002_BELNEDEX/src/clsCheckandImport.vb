@@ -362,6 +362,7 @@ Partial Public Class clsCheckandImport
 
             ' Failures are only logged as warnings and are never rethrown to the import.
             Adapt1.Fill(Res1)
+            send_mail = True
             ' Result-Code analysieren
             If Com1.Parameters("@errorcode").Value <> 0 Then
                 PrintLog("Mail konnte nicht versandt werden. " + Com1.Parameters("@errorcode").Value, EventLogEntryType.Warning)
@@ -458,11 +459,12 @@ Partial Public Class clsCheckandImport
 
                                 Else
                                     Try
-                                        ' If the lookup throws, Dokumentid keeps the value it held
-                                        ' from an earlier row.
+                                        ' If the lookup throws, Dokumentid is cleared and the row
+                                        ' ends in the Catch below.
                                         Dokumentid = get_bcdokumentid(IndexData.Rows(datarow).Item(3))
                                     Catch
-
+                                        Dokumentid = ""
+                                        Throw
                                     End Try
 
                                 End If
@@ -500,12 +502,13 @@ Partial Public Class clsCheckandImport
 
 
                                 Catch ex As Exception
+                                    Journal.Insert_Journal(datarow, IndexData.Rows(datarow).Item(1), IndexData.Rows(datarow).Item(11), IndexData.Rows(datarow).Item(12), "-17", "BL-Scan-Kennzeichen konnte nicht zurückgesetzt werden: " + ex.Message, Dokumentid, "")
                                 End Try
 
                             Else
 
-                                Import_Dokument(datarow)
-                                If BarcodeImport = False Or BarcodeImport = True Then
+                                ' Only a successful import is journaled here; a failure journals its own error.
+                                If Import_Dokument(datarow) Then
                                     Insert_Dokumentwerte(datarow)
 
                                     Journal.Insert_Journal((datarow), IndexData.Rows(datarow).Item(1), IndexData.Rows(datarow).Item(11), IndexData.Rows(datarow).Item(12), "0", "Dokument erfolgreich importiert" + PersUpdate, Dokumentid, "")

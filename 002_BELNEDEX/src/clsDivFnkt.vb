@@ -161,6 +161,8 @@ Public Class clsDivFnkt
                 ' The digit after the method name tells the stage: 0 read or write, 1 setup or
                 ' file open, 2 delete.
                 PrintOut("clsDivFnkt.Save_To_DB()." & "0" & ex1.Message, EventLogEntryType.Error)
+                fs.Close()
+                sqlConnection.Close()
                 Return (False)
             End Try
             fs = Nothing
@@ -228,6 +230,8 @@ Public Class clsDivFnkt
             Catch ex As Exception
 
                 PrintOut("clsDivFnkt.Save_blscan_To_DB()." & "0" & ex.Message, EventLogEntryType.Error)
+                fs.Close()
+                sqlConnection.Close()
                 Return (False)
             End Try
             fs = Nothing

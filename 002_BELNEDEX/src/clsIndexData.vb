@@ -40,10 +40,11 @@ Public Class clsIndexData
             ' The second test allows three characters before the declaration, such as a byte-order
             ' mark read as text; Len >= 8 keeps Substring in range.
             If UCase(Left(line, 5)) = "<?XML" Or (Len(line) >= 8 AndAlso UCase(line.Substring(3, 5)) = "<?XML") Then
-                ' xmlinput logs its own errors, so this branch returns True even when no table was
-                ' taken; Indexdata then keeps its previous value.
+                ' xmlinput logs its own errors; when it takes no table, Indexdata stays Nothing and
+                ' the file counts as not read.
+                Me.Indexdata = Nothing
                 xmlinput()
-                Return (True)
+                Return Me.Indexdata IsNot Nothing
             Else
                 Datentabelle_Erstellen()
                 Dim weiter As Boolean
@@ -222,13 +223,13 @@ Public Class clsIndexData
             Try
                 indexdaten.ReadXml(Me.IndexFileName)
             Catch
-                ' Fallback when ReadXml fails: the file is rewritten with & escaped and read
-                ' again; a second failure reaches the outer Catch. File numbers 21 and 22 do not
-                ' clash with number 1 used in getindexdata.
+                ' Fallback when ReadXml fails: the file is rewritten line by line with & escaped
+                ' and read again; a second failure reaches the outer Catch. File numbers 21 and 22
+                ' do not clash with number 1 used in getindexdata.
                 FileOpen(21, Me.IndexFileName, OpenMode.Input)
                 FileOpen(22, Me.IndexFileName & ".tmp", OpenMode.Output)
                 While Not EOF(21)
-                    Input(21, line)
+                    line = LineInput(21)
                     Dim pl As String = parsexml(line)
                     PrintLine(22, pl)
                 End While

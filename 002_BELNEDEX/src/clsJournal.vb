@@ -25,8 +25,8 @@ Public Class clsJournal
 	
 	''' <summary>
 	''' Inserts a job row with the start time and both flags at 0, then stores the generated number
-	''' in JournalNr for every later entry. A failure is swallowed after one more close attempt, and
-	''' JournalNr then keeps its previous value.
+	''' in JournalNr for every later entry and returns True. A failure goes to the event log after
+	''' one more close attempt, sets JournalNr to 0 and returns False.
 	''' </summary>
 	Function Open_Journal() As Boolean
 		' Neuen JournalSatz erzeugen
@@ -55,12 +55,16 @@ Public Class clsJournal
            ' The number is read after the insert, so it is only valid once Insert has succeeded.
            JournalNr = Journal.iImport_JobNr.Value
            Journal.Dispose()
-       Catch
+           Return True
+       Catch ex As Exception
            Try
                conn_journale.CloseConnection(True)
-           Catch ex As Exception
+           Catch
 
            End Try
+           PrintOut("clsJournal.Open_Journal()" & ex.Message, EventLogEntryType.Error)
+           JournalNr = 0
+           Return False
        End Try
 
 	End Function

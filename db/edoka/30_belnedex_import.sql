@@ -340,12 +340,14 @@ INSERT INTO fa_appl (ApplNr, Bezeichnung, EDOKA_Mitarbeiter, DTO_Parameter, Inpu
     Log_Mit_DTO, Mail_Empfaneger, Mail_Periodizitaet, Verarbeitungsart, erstellt_am, aktiv, mandantnr, OutputFormat) VALUES
 (801, 'IMP_CSV', 9999, 'mkdir -p /tmp/edkb08/dto && cp "%1" /tmp/edkb08/dto/', '/tmp/edkb08/input/', 0, 1, 1, '', 0, 1, NOW(), 1, 1, 'CSV'),
 (802, 'IMP_TXT', 9999, 'mkdir -p /tmp/edkb08/dto && cp "%1" /tmp/edkb08/dto/', '/tmp/edkb08/input/', 0, 1, 1, '', 0, 1, NOW(), 1, 1, 'TXT'),
-(803, 'IMP_XML', 9999, 'mkdir -p /tmp/edkb08/dto && cp "%1" /tmp/edkb08/dto/', '/tmp/edkb08/input/', 0, 1, 1, '', 0, 1, NOW(), 1, 1, 'XML');
+(803, 'IMP_XML', 9999, 'mkdir -p /tmp/edkb08/dto && cp "%1" /tmp/edkb08/dto/', '/tmp/edkb08/input/', 0, 1, 1, '', 0, 1, NOW(), 1, 1, 'XML'),
+(804, 'UVM', 9999, '', '/tmp/edkb08/input/', 0, 1, 0, '', 0, 1, NOW(), 1, 1, 'CSV');
 
 INSERT INTO fa_dokumenttyp (ApplNr, FA_Dokumenttyp, EDOKA_Dokumenttyp, Aktiv, erstellt_am) VALUES
 (801, 'KONTOAUSZUG', 5001, 1, NOW()), (801, 'KORRESPONDENZ', 5002, 1, NOW()),
 (802, 'KONTOAUSZUG', 5001, 1, NOW()), (802, 'KORRESPONDENZ', 5002, 1, NOW()),
-(803, 'KONTOAUSZUG', 5001, 1, NOW()), (803, 'KORRESPONDENZ', 5002, 1, NOW());
+(803, 'KONTOAUSZUG', 5001, 1, NOW()), (803, 'KORRESPONDENZ', 5002, 1, NOW()),
+(804, 'KORRESPONDENZ', 5002, 1, NOW());
 
 INSERT INTO cold_folder VALUES (1, 'EDOKA_IMPORT', 'EDKB08');
 

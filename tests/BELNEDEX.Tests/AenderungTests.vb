@@ -93,6 +93,10 @@ Public Class AenderungTests
         Dim werte As DataTable = Sql("EDOKA", "select wert from dokument_information where dokumentid = @p0 order by vorlagenfeldnr", id)
         Assert.Equal({"AVQ_AUTH_EXTL_REF;F-123", "Betrag;200.00", "Empfänger KST;KST 7", "Empfänger MA;Huber", "Applikation;FinFox"},
                      werte.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))))
+        ' Ein ungültiges Datum bricht das Update ab und wird als Fehler journalisiert.
+        e = Verarbeiten(n, Zeile(0, "UPD", 1, 100001, 11, "KONTOAUSZUG", 12, "{0}_1.pdf", 13, "PDF", 16, "2024-13-45", 17, "FinFox"))
+        Assert.Empty(e.Select("Statustext = 'Update Dokumentwerte'"))
+        Assert.Equal(1, Fehlerhaft(e))
     End Sub
 
     <Fact>

@@ -101,11 +101,14 @@ Public Class ImportTests
 
     <Fact>
     Public Sub Unbekannte_Funktion_wird_journalisiert_und_die_anderen_importiert()
-        Dim l As Lauf = Verarbeiten(2,
+        Dim l As Lauf = Verarbeiten(3,
             "XYZ,100001,,,,,,,,,,KONTOAUSZUG,{0}_1.pdf,PDF,,,,IMP_TXT",
-            "ADD,100002,,,,,,,,,,KORRESPONDENZ,{0}_2.pdf,PDF,,,,IMP_TXT")
+            "ADD,100002,,,,,,,,,,KORRESPONDENZ,{0}_2.pdf,PDF,,,,IMP_TXT",
+            "ADD,100002,,,,,,,,,,KORRESPONDENZ,{0}_3.pdf,PDF,,,,IMP_TXT,,,,A-12")
         Dim f As DataRow = Eintraege(l).Select("Statustext = 'Ungültige Funktion: XYZ'").Single()
         Assert.Equal({"0", "1"}, {CStr(f("RecordNo")), CStr(f("Status"))})
+        f = Eintraege(l).Select("Statustext = 'Archivreferenz: A-12 ist nicht numerisch'").Single()
+        Assert.Equal({"2", "12"}, {CStr(f("RecordNo")), CStr(f("Status"))})
         Dim e As DataRow = Importiert(l).Single()
         Assert.Equal(l.Name & "_2.pdf", CStr(e("Dateiname")))
         Assert.Equal(100002, CInt(Dokument(l, e)("nrpar00")))
@@ -131,6 +134,13 @@ Public Class ImportTests
         Dim xml As New DataSet
         xml.ReadXml(New StringReader(Bericht(l, "IMP_XML", "xml")))
         Assert.Contains(xml.Tables(0).Rows.Cast(Of DataRow), Function(r) CStr(r("Statustext")) = "EDOKA-Partner eröffnet." AndAlso CStr(r("Partnernr")) = neu.ToString)
+    End Sub
+
+    <Fact>
+    Public Sub UVM_speichert_die_externe_Referenz_aus_Spalte_23()
+        Dim l As Lauf = Verarbeiten(1, "ADD,100001,,,,,,,,,,KORRESPONDENZ,{0}_1.pdf,PDF,,,,UVM,,,,,,AVQ-REF-1")
+        Dim id As String = CStr(Importiert(l).Single()("EDOKA_Dokumentid"))
+        Assert.Contains("AVQ_AUTH_EXTL_REF;AVQ-REF-1", Sql("EDOKA", "select wert from dokument_information where dokumentid = @p0", id).Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))))
     End Sub
 
 End Class

@@ -132,7 +132,7 @@ Public Class XmlCanonSpTests
     Public Sub SP_mit_QR_Code_geht_an_EDOKA_und_Avaloq()
         ' Kopf (2 Spalten) vor den Indexzeilen: die erste Tabelle mit mehr als 20 Spalten zählt; "&" erst im zweiten Leseversuch
         Dim inhalt As String = Xml(New XElement("Kopf", New XElement("Absender", "SP"), New XElement("Anzahl", "3")),
-            Index(True, "Funktion", "ADD", "Kurzbezeichnung", "Meier AMP Co", "Dokumenttypnr", "SP_FORMULAR", "Dateiname", "{0}_1.pdf", "Dateiformat", "PDF",
+            Index(True, "Funktion", "ADD", "Kurzbezeichnung", "Meier AMP Co, ""Zuerich""", "Dokumenttypnr", "SP_FORMULAR", "Dateiname", "{0}_1.pdf", "Dateiformat", "PDF",
                   "Herkunftsapplikation", "SP", "qrcode", "dms_id:{0};bp_nr:100001;edk_doknr:5101", "send_edk", "1", "send_avq", "1"),
             Index(True, "Funktion", "ADD", "Dokumenttypnr", "SP_FORMULAR", "Dateiname", "{0}_2.pdf", "Dateiformat", "PDF", "Herkunftsapplikation", "SP",
                   "qrcode", "dms_id:{0};bp_nr:100002;pers_nr:100004;edk_doknr:5102", "send_edk", "1", "send_avq", "1"),
@@ -145,7 +145,7 @@ Public Class XmlCanonSpTests
         Assert.Equal({100001, 100004, 100001}, e.Select(Function(r) CInt(r("nrpar00"))))
         Assert.Equal({5101, 5102, 5103}, e.Select(Function(r) CInt(r("dokumenttypnr"))))
         Assert.Equal({"SP-Formular", "Personendokument", "Kundenauftrag"}, e.Select(Function(r) CStr(r("bezeichnung"))))
-        Assert.Contains("6: Meier & Co ", CStr(e(0)("Indexdaten")))
+        Assert.Contains("6: Meier & Co, ""Zuerich"" ", CStr(e(0)("Indexdaten")))
         For Each r As DataRow In e
             Dim id As String = CStr(r("dokumentid"))
             Assert.Single(Sql("EDOKA", "select * from doks where dokumentid = @p0", "EDKIMP" & Right(id, 16)).Rows)
@@ -188,9 +188,10 @@ Public Class XmlCanonSpTests
 
     <Fact>
     Public Sub Nicht_wohlgeformtes_XML_wird_journalisiert()
-        Dim name As String = Verarbeiten(0, {"<?xml version=""1.0""?>" & vbLf & "<Indexdaten><Index><Funktion>ADD</Funktion></Indexdaten>" & vbLf},
-                                         "Fehler beim einlesen der XML-Datei:%")
+        ' Der Job wird abgeschlossen: die Datei zählt keine Datensätze.
+        Dim name As String = Verarbeiten(0, {"<?xml version=""1.0""?>" & vbLf & "<Indexdaten><Index><Funktion>ADD</Funktion></Indexdaten>" & vbLf})
         Assert.Single(Journal(name).Where(Function(t) t.StartsWith("Fehler beim einlesen der XML-Datei:")))
+        Assert.Contains("Total Index-Datensätze: 0", Journal(name))
     End Sub
 
 End Class

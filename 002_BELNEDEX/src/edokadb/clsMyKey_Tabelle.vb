@@ -44,11 +44,13 @@ Namespace edokadb
                 End If
 
                 'Stored procedure ausfÃ¼hren
+                Dim geoeffnet As Boolean = False
                 Try
                     ' A locally created connection is already open here, so this Open throws and
                     ' the error is ignored. Any other Open failure is also swallowed and shows up
-                    ' from ExecuteNonQuery instead.
+                    ' from ExecuteNonQuery instead. Only a connection opened here is closed below.
                     cm.Connection.Open()
+                    geoeffnet = True
                 Catch ex As Exception
                     'very likely opened transaction. just ignore
                 End Try
@@ -60,9 +62,9 @@ Namespace edokadb
                 OutPutKey = CType(cm.Parameters("@dbkey").Value, Long)
                 m_iErrorCode = CType(cm.Parameters("@iErrorCode").Value, SqlInt32)
 
-                cm.Connection.Close()
-                ' This runs after Close, so the exception is raised with the connection already
-                ' closed.
+                If geoeffnet Then cm.Connection.Close()
+                ' This runs after the Close above, so the exception is raised with a connection
+                ' opened here already closed.
                 If Not m_iErrorCode.Equals(New SqlInt32(0)) Then
                     Throw New Exception("Stored Procedure 'sp_get_dbkey' reported the ErrorCode: " & m_iErrorCode.ToString)
                 End If
