@@ -396,6 +396,9 @@ Partial Public Class clsCheckandImport
 
         BLScan = False
         NoIndexdata = False
+        ' Set again by Check_Partnerzuordnung for a barcode row, so no flag carries over from a row
+        ' that stopped early.
+        BarcodeImport = False
         ' Check_Funktion also stores the uppercased function in Fnkt, and the ADD, REPL, UPD and
         ' DEL checks below compare against it.
         If Check_Funktion(UCase(IndexData.Rows(datarow).Item(0))) = False Then

@@ -137,6 +137,17 @@ Public Class ImportTests
     End Sub
 
     <Fact>
+    Public Sub Nach_einem_unbekannten_Barcode_wird_die_VV_Zeile_als_eigenes_Dokument_importiert()
+        Dim l As Lauf = Verarbeiten(3,
+            "ADD,100001,,,,,,,,,,KONTOAUSZUG,{0}_1.pdf,PDF,,,,IMP_CSV",
+            "ADD,,,9999999999999999,,,,,,,,KONTOAUSZUG,{0}_2.pdf,PDF,,,,IMP_CSV",
+            "ADD,,VV 12-345,,,,,,,,,KONTOAUSZUG,{0}_3.pdf,PDF,,,,IMP_CSV")
+        Dim e As DataRow() = Importiert(l)
+        Assert.Equal({l.Name & "_1.pdf", l.Name & "_3.pdf"}, e.Select(Function(x) CStr(x("Dateiname"))))
+        Assert.Equal(100003, CInt(Dokument(l, e(1))("nrpar00")))
+    End Sub
+
+    <Fact>
     Public Sub UVM_speichert_die_externe_Referenz_aus_Spalte_23()
         Dim l As Lauf = Verarbeiten(1, "ADD,100001,,,,,,,,,,KORRESPONDENZ,{0}_1.pdf,PDF,,,,UVM,,,,,,AVQ-REF-1")
         Dim id As String = CStr(Importiert(l).Single()("EDOKA_Dokumentid"))
