@@ -187,6 +187,15 @@ Public Class XmlCanonSpTests
     End Sub
 
     <Fact>
+    Public Sub Canon_Zeile_bekommt_den_Status_vom_Typ_11_nach_ihrem_eigenen_QR_Code()
+        Dim name As String = Verarbeiten(2, {
+            Zeile(0, "ADD", 1, "100001", 11, "LSV", 12, "{0}_1.pdf", 13, "PDF", 17, "IRIS_FORMS_LSV") & vbLf &
+            Zeile(0, "ADD", 1, "100001", 11, "LSV", 12, "{0}_2.pdf", 13, "PDF", 17, "IRIS_FORMS_LSV", 33, "QR-{0}") & vbLf})
+        Assert.Equal({0, 1}, {1, 2}.Select(Function(i) Sql("EDOKA", "select * from dokument d join dokument_status s on s.dokumenitid = d.dokumentid " &
+            "where d.FANummer2 = @p0 and s.status_bezeichnungnr = 11", name & "_" & i & ".pdf").Rows.Count))
+    End Sub
+
+    <Fact>
     Public Sub Nicht_wohlgeformtes_XML_wird_journalisiert()
         ' Der Job wird abgeschlossen: die Datei zählt keine Datensätze.
         Dim name As String = Verarbeiten(0, {"<?xml version=""1.0""?>" & vbLf & "<Indexdaten><Index><Funktion>ADD</Funktion></Indexdaten>" & vbLf})
