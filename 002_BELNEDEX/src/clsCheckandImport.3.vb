@@ -62,7 +62,6 @@ Partial Public Class clsCheckandImport
 
             conn_edoka.OpenConnection()
             partnerclass.Insert()
-            conn_edoka.CloseConnection(True)
 
             'Datarow
             IndexData.Rows(datarow)(1) = partnerclass.iNRPAR00.Value
