@@ -78,7 +78,7 @@ Public Class XmlCanonSpTests
         Return barcode
     End Function
 
-    ''' <summary>Gespeicherte Bytes als Text (die Speicherroutinen hängen ein Nullbyte an).</summary>
+    ''' <summary>Gespeicherte Bytes als Text.</summary>
     Private Shared Function Inhalt(ByVal bytes As Object) As String
         Return Text.Encoding.ASCII.GetString(CType(bytes, Byte())).TrimEnd(ChrW(10))
     End Function
