@@ -54,17 +54,11 @@ Public Class DatenbankTests
 
     <Fact>
     Public Sub Save_Indexdata_speichert_die_Indexdatei_unveraendert()
-        Dim cp As New clsConnectionProvider
-        cp.sConnectionString = Verbindung("journaleconn.cfg")
-        cp.OpenConnection()
-        Dim job As New clsImport_Job
-        job.cpMainConnectionProvider = cp
-        Assert.True(job.Insert())
-        cp.CloseConnection(False)
+        Dim job As Integer = CInt(Sql("EDOKA_Journale", "insert into import_job (ApplikationNr) values (0); select max(Import_JobNr) from import_job").Rows(0)(0))
         BELNEDEX.Globals.sConnectionString_journale = Verbindung("journaleconn.cfg")
         Dim datei As String = Path.GetTempFileName()
         File.WriteAllText(datei, "ADD,100001,,,,,,,,,,KONTOAUSZUG,a.pdf,PDF" & vbLf)
-        Assert.True(New BELNEDEX.clsDivFnkt().Save_Indexdata(job.iImport_JobNr.Value, datei))
-        Assert.Equal(File.ReadAllBytes(datei), CType(Sql("EDOKA_Journale", "select Indexdatei from import_job where Import_JobNr = @p0", job.iImport_JobNr.Value).Rows(0)(0), Byte()))
+        Assert.True(New BELNEDEX.clsDivFnkt().Save_Indexdata(job, datei))
+        Assert.Equal(File.ReadAllBytes(datei), CType(Sql("EDOKA_Journale", "select Indexdatei from import_job where Import_JobNr = @p0", job).Rows(0)(0), Byte()))
     End Sub
 End Class
