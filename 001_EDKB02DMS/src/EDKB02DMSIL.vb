@@ -594,10 +594,10 @@ Public Class EDKB02DMSIL
 
                 Dim ep_IL_Post As New Uri(Parameters.EntryPoint_IL)
 
-                ' SendRequest_A sets the SendError field as a side effect, and the check below
+                ' SendRequest sets the SendError field as a side effect, and the check below
                 ' depends on it. The response text, or the exception message, is journaled in both
                 ' cases.
-                Dim returned_response As String = SendRequest_A(ep_IL_Post, System.Text.Encoding.UTF8.GetBytes(JsonString), "application/json", "POST")
+                Dim returned_response As String = SendRequest(ep_IL_Post, System.Text.Encoding.UTF8.GetBytes(JsonString), "application/json", "POST")
 
                 PDebug("IL-Response", 3)
                 PDebug(returned_response)
@@ -636,7 +636,7 @@ Public Class EDKB02DMSIL
     End Function
 
 
-    Private Function SendRequest_A(ByVal uri As Uri, ByVal jsonDataBytes As Byte(), ByVal contentType As String, ByVal method As String) As String
+    Private Function SendRequest(ByVal uri As Uri, ByVal jsonDataBytes As Byte(), ByVal contentType As String, ByVal method As String) As String
 
         Dim req As WebRequest = WebRequest.Create(uri)
         Dim Antwort As String

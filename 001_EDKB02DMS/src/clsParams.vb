@@ -6,11 +6,11 @@ Public Class clsParams
     Private mConnectionstring_EDOKA As String
     Private mConnectionstring_DokTypMapping As String
     Private mconnectionstring_Journale As String
-    Private mEntrypPoint_IL As String
+    Private mEntryPoint_IL As String
     Private mBCK_TimerInterval As Integer
     Private mDocument_TimerInterval As Integer
-    Private mWachDir As String
-    Private mmTempDir As String
+    Private mWatchDir As String
+    Private mTempDir As String
     Private mTempDirOffice As String
     Private mAsOffice As String
     ''' <summary>
@@ -57,10 +57,10 @@ Public Class clsParams
     End Property
     Public Property EntryPoint_IL() As String
         Get
-            EntryPoint_IL = mEntrypPoint_IL
+            EntryPoint_IL = mEntryPoint_IL
         End Get
         Set(ByVal value As String)
-            mEntrypPoint_IL = value
+            mEntryPoint_IL = value
         End Set
     End Property
     Public Property BCK_TimerInterval() As Integer
@@ -81,21 +81,21 @@ Public Class clsParams
         End Set
     End Property
 
-    Public Property WachDir() As String
+    Public Property WatchDir() As String
         Get
-            WachDir = mWachDir
+            WatchDir = mWatchDir
         End Get
         Set(ByVal value As String)
-            mWachDir = value
+            mWatchDir = value
         End Set
     End Property
 
     Public Property TempDir() As String
         Get
-            TempDir = mmTempDir
+            TempDir = mTempDir
         End Get
         Set(ByVal value As String)
-            mmTempDir = value
+            mTempDir = value
         End Set
     End Property
 
@@ -212,7 +212,7 @@ Public Class clsParams
         EntryPoint_IL = My.Settings.Entrypoint_IL
         BCK_TimerInterval = CInt(My.Settings.BCK_Intervall)
         Document_Timerinterval = CInt(My.Settings.Dokument_Intervall)
-        WachDir = My.Settings.Watch_Dir
+        WatchDir = My.Settings.Watch_Dir
         TempDir = My.Settings.TempDir
         TempDirOffice = My.Settings.TempDirOffice
         AsOffice = My.Settings.OfficeFormat
