@@ -245,7 +245,7 @@ Public Class EDKB02DMSIL
 
             ''''''''''''''''''''''''''''''''''''''''''''''''
 
-            Dim dt As New DataTable
+            Dim dt As DataTable
             ' Create_OnBase_Datastream reads this field for dateiTyp, so it must be set before
             ' that call. In the archive pass Convert_Doc sets it for each row.
             OnBaseFiletype = "PDF"
@@ -319,8 +319,8 @@ Public Class EDKB02DMSIL
 
             deleteTempFiles()
 
-            Dim dt As New DataTable
-            Dim ds As New DataTable
+            Dim dt As DataTable
+            Dim ds As DataTable
 
             dt = db.Get_Archivdokumente()
 
@@ -484,7 +484,7 @@ Public Class EDKB02DMSIL
     End Function
 
     Public Function update_status(dokumentid As String) As Integer
-        Dim hist As New DataTable
+        Dim hist As DataTable
         ' Angezeigter Status
         hist = db.Get_Status(dokumentid)
 
@@ -531,8 +531,7 @@ Public Class EDKB02DMSIL
 
     Private Sub Create_OnBase_Datastream(dokumentid As String)
 
-        Dim ds As New DataSet
-        ds = db.Get_OnBase_Datastream(dokumentid)
+        Dim ds As DataSet = db.Get_OnBase_Datastream(dokumentid)
 
         Dim onbasedoc As New OnBaseDokument
 
@@ -560,7 +559,6 @@ Public Class EDKB02DMSIL
 
         onbasedoc.attributes = attribs
 
-        JsonString = ""
         JsonString = JsonConvert.SerializeObject(onbasedoc, Formatting.Indented)
 
 
@@ -717,9 +715,7 @@ Public Class EDKB02DMSIL
     Function Convert_Doc(dokumentid As String) As String
         Try
             PDebug("Start Convert Doc", 2)
-            Dim ds As New DataTable
-
-            ds = db.Get_Dokument(dokumentid)
+            Dim ds As DataTable = db.Get_Dokument(dokumentid)
 
 
             PDebug("Dok Read OK", 2)
@@ -849,8 +845,8 @@ Public Class EDKB02DMSIL
         WordTimer.Enabled = True
 
         Try
-            Dim doc As Word.Document = w.Documents.Open(filename.ToString)
-            doc.ExportAsFixedFormat(outputfile.ToString, Word.WdExportFormat.wdExportFormatPDF)
+            Dim doc As Word.Document = w.Documents.Open(filename)
+            doc.ExportAsFixedFormat(outputfile, Word.WdExportFormat.wdExportFormatPDF)
             doc.Close(False)
             ' closes the Document object
 
@@ -905,8 +901,8 @@ Public Class EDKB02DMSIL
 
             ' ActiveWorkbook below relies on this Open making the new file the active one, which
             ' is why leftover workbooks are closed first.
-            x.Workbooks.Open(filename.ToString)
-            x.ActiveWorkbook.ExportAsFixedFormat(Excel.XlFixedFormatType.xlTypePDF, outputfile.ToString, Excel.XlFixedFormatQuality.xlQualityStandard)
+            x.Workbooks.Open(filename)
+            x.ActiveWorkbook.ExportAsFixedFormat(Excel.XlFixedFormatType.xlTypePDF, outputfile, Excel.XlFixedFormatQuality.xlQualityStandard)
             x.ActiveWorkbook.Close(False)
             ' closes the WorkBook object
 

@@ -81,7 +81,6 @@ Public Class clsdb
     Public Function Get_Pendente_BCK() As DataTable
         Dim connection As SqlConnection = New SqlConnection(Connectionstring)
         Dim cmd As New SqlCommand
-        Dim dt As New DataTable
         Dim ds As New DataSet
         Dim da As New SqlDataAdapter(cmd)
 
@@ -114,7 +113,6 @@ Public Class clsdb
     Public Function Get_DokType(ByVal dokumentid As String) As String
         Dim connection As SqlConnection = New SqlConnection(Connectionstring)
         Dim cmd As New SqlCommand
-        Dim dt As New DataTable
         Dim ds As New DataSet
         Dim da As New SqlDataAdapter(cmd)
 
@@ -145,12 +143,11 @@ Public Class clsdb
         Dim dokumenttypnr As String
         dokumenttypnr = Get_DokType(Dokumentid)
         ' In VB, Nothing = "" is True, so a failed Get_DokType also takes this branch.
-        If dokumenttypnr = ("") Then
+        If dokumenttypnr = "" Then
             PDebug("Dokumenttyp zu Dokumentid: " & Dokumentid & " nicht vorhanden")
         Else
             Dim connection As SqlConnection = New SqlConnection(Connectionstring_DokTypMapping)
             Dim cmd As New SqlCommand
-            Dim dt As New DataTable
             Dim ds As New DataSet
             Dim da As New SqlDataAdapter(cmd)
 
@@ -172,7 +169,6 @@ Public Class clsdb
     Public Function Get_OnBase_Datastream(ByVal dokumentid As String) As DataSet
         Dim connection As SqlConnection = New SqlConnection(Connectionstring)
         Dim cmd As New SqlCommand
-        Dim dt As New DataTable
         Dim ds As New DataSet
         Dim da As New SqlDataAdapter(cmd)
 
@@ -237,7 +233,6 @@ Public Class clsdb
         Try
             Dim connection As SqlConnection = New SqlConnection(Connectionstring)
             Dim cmd As New SqlCommand
-            Dim dt As New DataTable
             Dim ds As New DataSet
             Dim da As New SqlDataAdapter(cmd)
 
@@ -263,7 +258,6 @@ Public Class clsdb
         Try
             Dim connection As SqlConnection = New SqlConnection(Connectionstring)
             Dim cmd As New SqlCommand
-            Dim dt As New DataTable
             Dim ds As New DataSet
             Dim da As New SqlDataAdapter(cmd)
 
@@ -290,7 +284,6 @@ Public Class clsdb
         Try
             Dim connection As SqlConnection = New SqlConnection(Connectionstring)
             Dim cmd As New SqlCommand
-            Dim dt As New DataTable
             Dim ds As New DataSet
             Dim da As New SqlDataAdapter(cmd)
 
@@ -317,7 +310,6 @@ Public Class clsdb
         Try
             Dim connection As SqlConnection = New SqlConnection(Connectionstring)
             Dim cmd As New SqlCommand
-            Dim dt As New DataTable
             Dim ds As New DataSet
             Dim da As New SqlDataAdapter(cmd)
 
@@ -360,10 +352,8 @@ Public Class clsdb
             ' Column index 1 depends on the column order of doks, because the query selects *.
             ' Changing the table layout changes which column is read.
             BinaryFileData = CType(DocsDataSet.Tables(0).Rows(0).Item(1), Byte())
-            Dim FileLength As Long
-            FileLength = BinaryFileData.Length
             OutFile = New System.IO.FileStream(sDokumentName, System.IO.FileMode.Create, System.IO.FileAccess.Write)
-            OutFile.Write(BinaryFileData, 0, CInt(FileLength))
+            OutFile.Write(BinaryFileData, 0, BinaryFileData.Length)
         Catch ex As Exception
             Return False
         Finally
@@ -386,7 +376,6 @@ Public Class clsdb
         Try
             Dim connection As SqlConnection = New SqlConnection(Connectionstring)
             Dim cmd As New SqlCommand
-            Dim dt As New DataTable
             Dim ds As New DataSet
             Dim da As New SqlDataAdapter(cmd)
 
