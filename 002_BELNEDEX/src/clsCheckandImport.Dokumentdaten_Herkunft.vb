@@ -3,8 +3,6 @@ Imports System.Data.SqlClient
 Partial Public Class clsCheckandImport
 
 
-#Region "previous clsCheckAndImport"
-
     ''' <summary>
     ''' Creates a prospect partner from the index columns. Column 5 must be filled, otherwise it
     ''' returns False without writing anything. On success the new partner number is written into
@@ -279,5 +277,4 @@ Partial Public Class clsCheckandImport
         End Try
 
     End Function
-#End Region
 End Class

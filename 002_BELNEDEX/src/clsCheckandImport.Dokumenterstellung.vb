@@ -2,7 +2,6 @@ Imports BELNEDEX.edokadb
 
 Partial Class clsCheckandImport
 
-#Region " "
     ''' <summary>
     ''' Creates the conditional-return document for the given IndexData row, then sets its status,
     ''' COLD index and index value.
@@ -284,7 +283,6 @@ Partial Class clsCheckandImport
     End Function
 
 
-#End Region
 
     Private Function Generic_Select(ByVal typ As Integer) As DataTable
 

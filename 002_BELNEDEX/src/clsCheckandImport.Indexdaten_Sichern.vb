@@ -6,9 +6,6 @@ Imports BELNEDEX.edokadb
 
 Partial Public Class clsCheckandImport
 
-#Region "Member variables"
-#End Region
-
     Private Sub copy_indexdata(ByVal dokument_id As String, ByVal Status As String)
         Dim dokumentcoldindexwert_adapter As SqlClient.SqlDataAdapter
         Dim dokumentcoldindexwert_adapter_ohne_kriterien As SqlClient.SqlDataAdapter
