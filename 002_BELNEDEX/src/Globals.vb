@@ -65,13 +65,13 @@ Module Globals
     ''' Entry type defaults to Information, so callers that pass no type log plain information
     ''' entries.
     ''' </summary>
-    Public Sub PrintLog(ByVal message As String, Optional ByVal eventmessage As System.Diagnostics.EventLogEntryType = System.Diagnostics.EventLogEntryType.Information)
+    Public Sub PrintLog(ByVal message As String, Optional ByVal LogEntryType As System.Diagnostics.EventLogEntryType = System.Diagnostics.EventLogEntryType.Information)
         'evtl. Log Quelle hinzufügen und Meldung in Log schreiben
         If Not System.Diagnostics.EventLog.SourceExists("EDKB08") Then
             System.Diagnostics.EventLog.CreateEventSource("EDKB08", "EDKB08 Log")
         End If
         EVLog.Source = "EDKB08 Log"
-        System.Diagnostics.EventLog.WriteEntry(EVLog.Source, message, eventmessage)
+        System.Diagnostics.EventLog.WriteEntry(EVLog.Source, message, LogEntryType)
     End Sub
 
 

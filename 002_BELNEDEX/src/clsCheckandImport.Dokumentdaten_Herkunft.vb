@@ -169,20 +169,20 @@ Partial Public Class clsCheckandImport
     ''' Only the ASCII digits 0 to 9 pass, so "0042" is accepted and "-1", "1.5" or " 7" are not. An
     ''' empty string returns allownothing.
     ''' </summary>
-    Private Function Check_For_Numeric_Format(ByVal C_S As String, ByVal allownothing As Boolean) As Boolean
-        Dim Test2 As Integer
+    Private Function Check_For_Numeric_Format(ByVal wert As String, ByVal allownothing As Boolean) As Boolean
+        Dim i As Integer
         Dim anzahl As Integer
-        If C_S = "" Then
+        If wert = "" Then
             If allownothing Then
                 Return True
             Else
                 Return False
             End If
         Else
-            anzahl = Len(C_S)
-            C_S = LCase(C_S)
-            For Test2 = 1 To anzahl
-                If Mid(C_S, Test2, 1) < "0" Or Mid(C_S, Test2, 1) > "9" Then
+            anzahl = Len(wert)
+            wert = LCase(wert)
+            For i = 1 To anzahl
+                If Mid(wert, i, 1) < "0" Or Mid(wert, i, 1) > "9" Then
                     Return False
                 End If
             Next

@@ -107,7 +107,7 @@ Partial Class clsCheckandImport
 
     Private Function Dokumentstatus_erstellen_und_Status_Setzen(ByVal dokumentid As String, ByVal erstellen As Boolean, Optional ByVal BLKunde As Integer = 0) As Integer
 
-        Dim arabeiten As Integer
+        Dim eingangsarchiv_statusnr As Integer
 
         Dim dtstatus As New DataTable
 
@@ -163,7 +163,7 @@ Partial Class clsCheckandImport
                 'Wenn nur Barcodekopie dann break beim eintrag Barcodedokument erfasst ist letzter eintrag
                 If dtstatus.Rows(i).Item(2) = 3 Or dtstatus.Rows(i).Item(2) = 11 Then
 
-                    arabeiten = dtstatus.Rows(i).Item(0)
+                    eingangsarchiv_statusnr = dtstatus.Rows(i).Item(0)
 
                     Exit For
 
@@ -173,7 +173,7 @@ Partial Class clsCheckandImport
 
         End If
 
-        Return arabeiten
+        Return eingangsarchiv_statusnr
 
     End Function
 
@@ -198,17 +198,17 @@ Partial Class clsCheckandImport
             User = ""
         End Try
 
-        Dim secondid As String = ""
+        Dim stapelkennung As String = ""
         Try
-            secondid = IndexData.Rows(datarow)("Stapelkennung")
+            stapelkennung = IndexData.Rows(datarow)("Stapelkennung")
         Catch ex As Exception
-            secondid = ""
+            stapelkennung = ""
         End Try
 
         sqlcmd.Parameters.Add(New SqlClient.SqlParameter("@dokumentid", Data.SqlDbType.VarChar, 225, ParameterDirection.Input, True, 10, 0, "", Data.DataRowVersion.Proposed, dokumentid))
         sqlcmd.Parameters.Add(New SqlClient.SqlParameter("@canonid", Data.SqlDbType.VarChar, 225, ParameterDirection.Input, True, 10, 0, "", Data.DataRowVersion.Proposed, ""))
         sqlcmd.Parameters.Add(New SqlClient.SqlParameter("@scanuser", Data.SqlDbType.VarChar, 225, ParameterDirection.Input, True, 10, 0, "", Data.DataRowVersion.Proposed, User))
-        sqlcmd.Parameters.Add(New SqlClient.SqlParameter("@stapelnr", Data.SqlDbType.VarChar, 225, ParameterDirection.Input, True, 10, 0, "", Data.DataRowVersion.Proposed, secondid))
+        sqlcmd.Parameters.Add(New SqlClient.SqlParameter("@stapelnr", Data.SqlDbType.VarChar, 225, ParameterDirection.Input, True, 10, 0, "", Data.DataRowVersion.Proposed, stapelkennung))
         sqlcmd.Parameters.Add(New SqlClient.SqlParameter("@wert", Data.SqlDbType.VarChar, 225, ParameterDirection.Output, True, 10, 0, "", Data.DataRowVersion.Proposed, ""))
 
         Try

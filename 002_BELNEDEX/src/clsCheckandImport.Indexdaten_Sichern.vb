@@ -133,7 +133,7 @@ Partial Public Class clsCheckandImport
         maxwert_adapter.Dispose()
     End Sub
 
-    Private Sub DokumentColdIndexWert_Insert(ByVal dtOrg As DataTable, ByVal i1 As Integer, ByVal i2 As Integer)
+    Private Sub DokumentColdIndexWert_Insert(ByVal dtOrg As DataTable, ByVal ist_aktuell As Integer, ByVal ist_alt As Integer)
         Dim i As Integer
         Dim dokumentcoldindexwert As New clsDokumentcoldindexwert
         Dim wert As String
@@ -161,7 +161,7 @@ Partial Public Class clsCheckandImport
         For i = 0 To dtOrg.Rows.Count - 1
             ' Only the index types whose flag was set in copy_indexdata are inserted again. A type
             ' that had no "Aktuell" or "Alt" row gets no new row.
-            If (i1 = 1 And dtOrg.Rows(i).Item("indextyp") = 1) Or (i2 = 1 And dtOrg.Rows(i).Item("indextyp") = 2) Then
+            If (ist_aktuell = 1 And dtOrg.Rows(i).Item("indextyp") = 1) Or (ist_alt = 1 And dtOrg.Rows(i).Item("indextyp") = 2) Then
                 ' This takes indextyp by column position 1, not by name, so the column order of
                 ' dokumentcoldindexwert matters here.
                 dokumentcoldindexwert.iIndextyp = New SqlInt32(CInt(dtOrg.Rows(i).Item(1)))
@@ -331,23 +331,23 @@ Partial Public Class clsCheckandImport
         Dim dataadapter As SqlClient.SqlDataAdapter
         Dim import_ds As DataSet
         Dim Statement As String
-        Dim kwds As New DataSet
-        Dim kdert As New DataTable
+        Dim indexdata_ds As New DataSet
+        Dim indexdata_zeile As New DataTable
 
         ' Clone copies only the schema. Exactly one row, this import's row, goes into the DataSet
         ' written as XML.
-        kdert = IndexData.Clone
-        kdert.Rows.Clear()
+        indexdata_zeile = IndexData.Clone
+        indexdata_zeile.Rows.Clear()
         ' Str puts a leading space in front of positive numbers, which LTrim removes. For example,
         ' journal 42 and row 3 give "42_3_Indexdata.xml".
         BlobFile2 = LTrim(Str(Globals.Journal.JournalNr)) & "_" & LTrim(Str(datarow_nr)) & "_Indexdata.xml"
-        kdert.ImportRow(IndexData.Rows(datarow_nr))
-        kwds.Tables.Add(kdert)
-        kwds.WriteXml(Globals.Params.TempPfad & BlobFile2)
-        kdert.Rows.Clear()
-        kwds.Tables.Clear()
-        kdert.Dispose()
-        kwds.Dispose()
+        indexdata_zeile.ImportRow(IndexData.Rows(datarow_nr))
+        indexdata_ds.Tables.Add(indexdata_zeile)
+        indexdata_ds.WriteXml(Globals.Params.TempPfad & BlobFile2)
+        indexdata_zeile.Rows.Clear()
+        indexdata_ds.Tables.Clear()
+        indexdata_zeile.Dispose()
+        indexdata_ds.Dispose()
 
         BlobFile = ""
 

@@ -316,21 +316,21 @@ Partial Public Class clsCheckandImport
             Journal.Insert_Journal(datarow, IndexData.Rows(datarow)(1), IndexData.Rows(datarow)(13), IndexData.Rows(datarow)(12), 115, "Datei konnte nicht in die EDOKA-Datenbank gespeichert werden.", "", "")
         End If
 
-        Dim x As New edokadb.clsDokument()
-        x.sDokumentid = Dokumentid : x.cpMainConnectionProvider = conn_edoka : x.SelectOne()
+        Dim dokclass As New edokadb.clsDokument()
+        dokclass.sDokumentid = Dokumentid : dokclass.cpMainConnectionProvider = conn_edoka : dokclass.SelectOne()
         ' Errors while closing after SelectOne are ignored so the update can go ahead.
         Try : conn_edoka.CloseConnection(True) : Catch : End Try
 
-        x.sDokumentname = CStr(IndexData.Rows(datarow)(12))
-        x.iStatusnr = Dokumentstatus_erstellen_und_Status_Setzen(datarow, False, 0)
+        dokclass.sDokumentname = CStr(IndexData.Rows(datarow)(12))
+        dokclass.iStatusnr = Dokumentstatus_erstellen_und_Status_Setzen(datarow, False, 0)
         ' Clearing both archived flags and Colddokumentid and setting Bereit_zur_archivierung
         ' marks the replaced file to be archived again as a new document.
-        x.bBereit_zur_archivierung = True
-        x.bAusgangsarchiviert = False
-        x.bEingangsarchiviert = False
-        x.sColddokumentid = ""
+        dokclass.bBereit_zur_archivierung = True
+        dokclass.bAusgangsarchiviert = False
+        dokclass.bEingangsarchiviert = False
+        dokclass.sColddokumentid = ""
         conn_edoka.OpenConnection()
-        x.Update() : conn_edoka.CloseConnection(True) : x.Dispose()
+        dokclass.Update() : conn_edoka.CloseConnection(True) : dokclass.Dispose()
 
         ' For an already archived document, the existing index data is copied with the value "Alt"
         ' before the new values are written.

@@ -61,7 +61,7 @@ Partial Public Class clsCheckandImport
             Dim doktypnr_add As String
             Dim send_edk_add As String
             Dim send_avq_add As String
-            Dim edoc_user As String
+            Dim pers_update As String
             Dim edoc_doknr As String
             Dim embed_person_nr As String
 
@@ -102,7 +102,7 @@ Partial Public Class clsCheckandImport
                 End Try
 
                 partnernr_add = ""
-                edoc_user = ""
+                pers_update = ""
 
                 edoc_doknr = ""
                 embed_person_nr = ""
@@ -120,11 +120,11 @@ Partial Public Class clsCheckandImport
                     ' The qrcode is read as semicolon-separated key:value pairs, e.g.
                     ' "bp_nr:123;pers_nr:45;edk_doknr:7". Unknown keys are ignored, and a repeated
                     ' key keeps its last value.
-                    Dim arr_slash_divided() As String = docs_to_import.Split(";")
+                    Dim arr_semicolon_divided() As String = docs_to_import.Split(";")
                     Dim arr_doc_divided() As String
 
-                    For j = 0 To arr_slash_divided.Length - 1
-                        arr_doc_divided = arr_slash_divided(j).Split(":")
+                    For j = 0 To arr_semicolon_divided.Length - 1
+                        arr_doc_divided = arr_semicolon_divided(j).Split(":")
 
                         Select Case arr_doc_divided(0)
                             Case "bp_nr"
@@ -158,7 +158,7 @@ Partial Public Class clsCheckandImport
                             Input(22, pers)
                             If (pers = edoc_doknr) Then
                                 Me.IndexData.Rows(i).Item("partnernr") = embed_person_nr
-                                edoc_user = " / Person aus QRCode verwendet"
+                                pers_update = " / Person aus QRCode verwendet"
                             End If
 
                         Loop
@@ -183,7 +183,7 @@ Partial Public Class clsCheckandImport
                 ' is used only when the document number was listed; otherwise the partner number
                 ' from the SST is written by position into column 1.
                 If (partnernr_canon = "") Then
-                    If (Not (embed_person_nr = "") And Not (edoc_user = "")) Then
+                    If (Not (embed_person_nr = "") And Not (pers_update = "")) Then
                         Me.IndexData.Rows(i).Item("partnernr") = embed_person_nr
                     Else
                         Me.IndexData.Rows(i).Item(1) = AvqSST.BPNr
@@ -196,7 +196,7 @@ Partial Public Class clsCheckandImport
 
                 ' Import in DMS
                 If (AvqSST.DeliverToEDK) Then
-                    Checkdata(True, i, edoc_user)
+                    Checkdata(True, i, pers_update)
                 Else
                     Journal.Insert_Journal("", "", "", "", "", "Applikation: SP - Dokument soll nicht in Edoka importiert werden. BP-Nr: " + AvqSST.BPNr, "", "")
                 End If

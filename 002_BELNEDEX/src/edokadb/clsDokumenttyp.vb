@@ -390,7 +390,7 @@ Namespace edokadb
 			Dim dtReturn As DataTable = New DataTable("dokumenttyp")
 			' The adapter executes cmdToExecute, so the connection, the transaction and the
 			' parameters must be set on the command before Fill runs.
-			Dim myReader As SqlDataAdapter = New SqlDataAdapter(cmdToExecute)		' DataAdapter für die Befehls- und Connectionobjekte
+			Dim adapter As SqlDataAdapter = New SqlDataAdapter(cmdToExecute)		' DataAdapter für die Befehls- und Connectionobjekte
 
 
 			cmdToExecute.CommandText = "dbo.[pr_dokumenttyp_SelectOne]"
@@ -416,7 +416,7 @@ Namespace edokadb
 
 
 				' Daten holen
-				myReader.Fill(dtReturn)
+				adapter.Fill(dtReturn)
 
 				' get output parameter values
 				m_iErrorCode = CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlInt32)
@@ -655,7 +655,7 @@ Namespace edokadb
 				cmdToExecute.Dispose()
 				' The adapter is disposed together with the command, because both are created for
 				' this call only.
-				myReader.Dispose()
+				adapter.Dispose()
 
 			End Try
 		End Function
@@ -667,7 +667,7 @@ Namespace edokadb
 		Public Overrides Function SelectAll() As DataTable
 			Dim cmdToExecute As SqlCommand = New SqlCommand
 			Dim dtReturn As DataTable = New DataTable("dokumenttyp")
-			Dim myReader As SqlDataAdapter = New SqlDataAdapter(cmdToExecute)		' DataAdapter für die Befehls- und Connectionobjekte
+			Dim adapter As SqlDataAdapter = New SqlDataAdapter(cmdToExecute)		' DataAdapter für die Befehls- und Connectionobjekte
 
 
 			cmdToExecute.CommandText = "dbo.[pr_dokumenttyp_SelectAll]"
@@ -688,7 +688,7 @@ Namespace edokadb
 				End If
 
 				' Daten holen
-				myReader.Fill(dtReturn)
+				adapter.Fill(dtReturn)
 
 				' get output parameter values
 				m_iErrorCode = CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlInt32)
@@ -709,7 +709,7 @@ Namespace edokadb
 					Me.m_scoMainConnection.Close()
 				End If
 				cmdToExecute.Dispose()
-				myReader.Dispose()
+				adapter.Dispose()
 
 			End Try
 		End Function

@@ -173,8 +173,8 @@ Namespace edokadb
 
             cmdSelectById.CommandText = "dbo.[pr_inport_Import_Daten_SelectOne]"
             cmdSelectById.CommandType = CommandType.StoredProcedure
-            Dim m_dt As New DataTable("Import_Daten")
-            Dim m_da As New SqlClient.SqlDataAdapter(cmdSelectById)
+            Dim dt As New DataTable("Import_Daten")
+            Dim da As New SqlClient.SqlDataAdapter(cmdSelectById)
 
             cmdSelectById.Connection = m_scoMainConnection
 
@@ -188,7 +188,7 @@ Namespace edokadb
                     If m_cpMainConnectionProvider.bIsTransactionPending = True Then cmdSelectById.Transaction = m_cpMainConnectionProvider.stCurrentTransaction
                 End If
 
-                m_da.Fill(m_dt)
+                da.Fill(dt)
                 ' The output parameter is read only after Fill has consumed the whole result set;
                 ' before that its value is not yet available.
                 m_iErrorCode = CType(cmdSelectById.Parameters.Item("@iErrorCode").Value, SqlTypes.SqlInt32)
@@ -199,26 +199,26 @@ Namespace edokadb
 
                 ' With no rows the fields keep their previous values. With several rows only the
                 ' first is copied.
-                If m_dt.Rows.Count > 0 Then
+                If dt.Rows.Count > 0 Then
 
                     ' The key column is read without a DBNull check, which matches the setter's
                     ' rule that the key is never null.
-                    m_iImport_Data_Nr = New SqlInt32(CType(m_dt.Rows(0)("Import_Data_Nr"), Integer))
-                    If m_dt.Rows(0)("Import_Jobnr") Is System.DBNull.Value Then m_iImport_Jobnr = SqlInt32.Null Else m_iImport_Jobnr = New SqlInt32(CType(m_dt.Rows(0)("Import_Jobnr"), Integer))
-                    If m_dt.Rows(0)("datenformat") Is System.DBNull.Value Then m_sDatenformat = SqlString.Null Else m_sDatenformat = New SqlString(CType(m_dt.Rows(0)("datenformat"), String))
+                    m_iImport_Data_Nr = New SqlInt32(CType(dt.Rows(0)("Import_Data_Nr"), Integer))
+                    If dt.Rows(0)("Import_Jobnr") Is System.DBNull.Value Then m_iImport_Jobnr = SqlInt32.Null Else m_iImport_Jobnr = New SqlInt32(CType(dt.Rows(0)("Import_Jobnr"), Integer))
+                    If dt.Rows(0)("datenformat") Is System.DBNull.Value Then m_sDatenformat = SqlString.Null Else m_sDatenformat = New SqlString(CType(dt.Rows(0)("datenformat"), String))
                     ' The blob comes back as a byte array and is wrapped as SqlBinary; DBNull
                     ' becomes SqlBinary.Null, not an empty array.
-                    If m_dt.Rows(0)("daten") Is System.DBNull.Value Then m_blobDaten = SqlBinary.Null Else m_blobDaten = New SqlBinary(CType(m_dt.Rows(0)("daten"), Byte()))
+                    If dt.Rows(0)("daten") Is System.DBNull.Value Then m_blobDaten = SqlBinary.Null Else m_blobDaten = New SqlBinary(CType(dt.Rows(0)("daten"), Byte()))
                 End If
                 ' Return the complete result rows collection...
-                Return m_dt
+                Return dt
             Catch Exc As Exception
                 Throw New Exception("clsImport_Daten::SelectOne::Error occured.", Exc)
             Finally
                 If m_bMainConnectionIsCreatedLocal = True Then m_scoMainConnection.Close()
                 ' The command and adapter are disposed on every path, including failures.
                 cmdSelectById.Dispose()
-                m_da.Dispose()
+                da.Dispose()
             End Try
 
         End Function
@@ -230,8 +230,8 @@ Namespace edokadb
             Dim cmdSelectAll As New SqlClient.SqlCommand
             cmdSelectAll.CommandText = "dbo.[pr_inport_Import_Daten_SelectAll]"
             cmdSelectAll.CommandType = CommandType.StoredProcedure
-            Dim m_dt As New DataTable("Import_Daten")
-            Dim m_da As New SqlClient.SqlDataAdapter(cmdSelectAll)
+            Dim dt As New DataTable("Import_Daten")
+            Dim da As New SqlClient.SqlDataAdapter(cmdSelectAll)
 
             cmdSelectAll.Connection = m_scoMainConnection
 
@@ -244,20 +244,20 @@ Namespace edokadb
                     If m_cpMainConnectionProvider.bIsTransactionPending = True Then cmdSelectAll.Transaction = m_cpMainConnectionProvider.stCurrentTransaction
                 End If
 
-                m_da.Fill(m_dt)
+                da.Fill(dt)
                 m_iErrorCode = CType(cmdSelectAll.Parameters.Item("@iErrorCode").Value, SqlTypes.SqlInt32)
 
                 If m_iErrorCode.Equals(New SqlInt32(0)) = False Then
                     Throw New Exception("Stored Procedure 'pr_inport_Import_Daten_SelectAll' reported the ErrorCode: " & m_iErrorCode.ToString)
                 End If
                 ' Return the complete result rows collection...
-                Return m_dt
+                Return dt
             Catch Exc As Exception
                 Throw New Exception("clsImport_Daten::SelectAll::Error occured.", Exc)
             Finally
                 If m_bMainConnectionIsCreatedLocal = True Then m_scoMainConnection.Close()
                 cmdSelectAll.Dispose()
-                m_da.Dispose()
+                da.Dispose()
             End Try
 
         End Function

@@ -235,7 +235,7 @@ Public Class clsVV
     ''' </summary>
     Public Overrides Function Delete() As Boolean
         Dim sqlcomDelete as System.Data.SqlClient.SQLCommand
-        Dim sqlprmDTMRCR00 as System.Data.SqlClient.SQLParameter
+        Dim sqlprmNRVVG00 as System.Data.SqlClient.SQLParameter
         Dim sqlprmErrorCode as System.Data.SqlClient.SQLParameter
 
         Delete = False
@@ -247,8 +247,8 @@ Public Class clsVV
         sqlcomDelete.Connection = m_scoMainConnection
 
         Try
-            sqlprmDTMRCR00 = New System.Data.SqlClient.SQLParameter("@iNRVVG00", System.Data.SqlDbType.Int, 4, ParameterDirection.Input, False, 10, 0, "", System.Data.DataRowVersion.Proposed, Me.m_iNRVVG00)
-            sqlcomDelete.Parameters.Add(sqlprmDTMRCR00)
+            sqlprmNRVVG00 = New System.Data.SqlClient.SQLParameter("@iNRVVG00", System.Data.SqlDbType.Int, 4, ParameterDirection.Input, False, 10, 0, "", System.Data.DataRowVersion.Proposed, Me.m_iNRVVG00)
+            sqlcomDelete.Parameters.Add(sqlprmNRVVG00)
 
             sqlprmErrorCode = New System.Data.SqlClient.SQLParameter("@iErrorCode", System.Data.SqlDbType.Int, 4, ParameterDirection.Output, True, 10, 0, "", System.Data.DataRowVersion.Proposed, Me.m_iErrorCode)
             sqlcomDelete.Parameters.Add(sqlprmErrorCode)
@@ -287,11 +287,11 @@ Public Class clsVV
     ''' </summary>
     Public Overrides Function SelectOne() As DataTable
         Dim sqlcomSelectOne As System.Data.SqlClient.SQLCommand
-        Dim sqlprmDTMRCR00 As System.Data.SqlClient.SQLParameter
+        Dim sqlprmNRVVG00 As System.Data.SqlClient.SQLParameter
         Dim sqlprmErrorCode As System.Data.SqlClient.SQLParameter
 
         Dim resultDataTable As New DataTable("VV")
-        Dim dtadCustomers As SqlClient.SqlDataAdapter
+        Dim adapter As SqlClient.SqlDataAdapter
 
         sqlcomSelectOne = New System.Data.SqlClient.SQLCommand
 
@@ -299,12 +299,12 @@ Public Class clsVV
         sqlcomSelectOne.CommandType = CommandType.StoredProcedure
         ' The adapter keeps this command object. The connection and parameters assigned after this
         ' line therefore still apply when Fill runs.
-        dtadCustomers = New SqlClient.SqlDataAdapter(sqlcomSelectOne)
+        adapter = New SqlClient.SqlDataAdapter(sqlcomSelectOne)
         sqlcomSelectOne.Connection = m_scoMainConnection
 
         Try
-            sqlprmDTMRCR00 = New System.Data.SqlClient.SQLParameter("@iNRVVG00", System.Data.SqlDbType.Int, 4, ParameterDirection.Input, False, 10, 0, "", System.Data.DataRowVersion.Proposed, Me.m_iNRVVG00)
-            sqlcomSelectOne.Parameters.Add(sqlprmDTMRCR00)
+            sqlprmNRVVG00 = New System.Data.SqlClient.SQLParameter("@iNRVVG00", System.Data.SqlDbType.Int, 4, ParameterDirection.Input, False, 10, 0, "", System.Data.DataRowVersion.Proposed, Me.m_iNRVVG00)
+            sqlcomSelectOne.Parameters.Add(sqlprmNRVVG00)
 
             sqlprmErrorCode = New System.Data.SqlClient.SQLParameter("@iErrorCode", System.Data.SqlDbType.Int, 4, ParameterDirection.Output, True, 10, 0, "", System.Data.DataRowVersion.Proposed, Me.m_iErrorCode)
             sqlcomSelectOne.Parameters.Add(sqlprmErrorCode)
@@ -317,7 +317,7 @@ Public Class clsVV
                 End If
             End If
 
-            dtadCustomers.Fill(resultDataTable)
+            adapter.Fill(resultDataTable)
 
             ' The error code is read only after Fill. Output parameters are filled in only once
             ' the result set has been read to the end, and Fill does that.
@@ -392,7 +392,7 @@ Public Class clsVV
                 m_scoMainConnection.Close()
             End If
             sqlcomSelectOne.Dispose()
-            dtadCustomers.Dispose()
+            adapter.Dispose()
         End Try
     End Function
 
@@ -404,13 +404,13 @@ Public Class clsVV
         Dim sqlprmErrorCode As System.Data.SqlClient.SQLParameter
 
         Dim resultDataTable As New  DataTable("VV")
-        Dim dtadCustomers As SqlClient.SqlDataAdapter
+        Dim adapter As SqlClient.SqlDataAdapter
 
         sqlcomSelectAll = New System.Data.SqlClient.SQLCommand
 
         sqlcomSelectAll.CommandText = "dbo.[pr_VV_SelectAll]"
         sqlcomSelectAll.CommandType = CommandType.StoredProcedure
-        dtadCustomers = New SqlClient.SqlDataAdapter(sqlcomSelectAll)
+        adapter = New SqlClient.SqlDataAdapter(sqlcomSelectAll)
         sqlcomSelectAll.Connection = m_scoMainConnection
 
         Try
@@ -427,7 +427,7 @@ Public Class clsVV
 
             ' As in SelectOne, the error code is checked only after Fill has read the whole
             ' result.
-            dtadCustomers.Fill(resultDataTable)
+            adapter.Fill(resultDataTable)
 
             m_iErrorCode = CType(sqlcomSelectAll.Parameters.Item("@iErrorCode").Value, System.Data.SqlTypes.SqlInt32)
             If Not (m_iErrorCode.Equals(New System.Data.SqlTypes.SqlInt32(0))) Then
@@ -445,7 +445,7 @@ Public Class clsVV
                 m_scoMainConnection.Close()
             End If
             sqlcomSelectAll.Dispose()
-            dtadCustomers.Dispose()
+            adapter.Dispose()
         End Try
     End Function
 #End Region
