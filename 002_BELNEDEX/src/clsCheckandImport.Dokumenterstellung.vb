@@ -109,7 +109,7 @@ Partial Class clsCheckandImport
 
         Dim eingangsarchiv_statusnr As Integer
 
-        Dim dtstatus As New DataTable
+        Dim dtstatus As DataTable
 
         Dim i As Integer
 

@@ -204,7 +204,7 @@ DataRowVersion.Proposed, wert))
     ''' </returns>
     Private Function Dokumentstatus_erstellen_und_Status_Setzen(ByVal datarow As Integer, ByVal erstellen As Boolean, Optional ByVal BLKunde As Integer = 0) As Integer
         Dim eingangsarchiv_statusnr As Integer
-        Dim dt_Status As New DataTable
+        Dim dt_Status As DataTable
         Dim z As Integer
         Dim datumzeit As DateTime = DateAdd(DateInterval.Second, -5, Now)
         Dim eingangsarchiv_setzen As Boolean = False

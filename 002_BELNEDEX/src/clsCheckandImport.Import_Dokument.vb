@@ -108,7 +108,7 @@ Partial Public Class clsCheckandImport
                     rs_DokuStatus.cpMainConnectionProvider = conn_edoka
                     ' A null status number throws inside this Try, and the check is then skipped
                     ' silently.
-                    rs_DokuStatus.iDokument_statusnr = CInt(dokColdstatus.iStatusnr.Value)
+                    rs_DokuStatus.iDokument_statusnr = dokColdstatus.iStatusnr.Value
                     rs_DokuStatus.SelectOne()
 
                     ' Inactive records and status designation -3 are journaled as already deleted
@@ -213,7 +213,7 @@ Partial Public Class clsCheckandImport
             AllowOverwriteByQRCode = IndexData.Rows(0)("qrcode") <> ""
 
         Catch ex As Exception
-            AllowOverwriteByQRCode = 0
+            AllowOverwriteByQRCode = False
         End Try
 
         If Herkunftsapplikation.Rows(0)(1) = "EDKB09" Then
@@ -359,9 +359,7 @@ Partial Public Class clsCheckandImport
                     End If
 
                 Next
-                Dim TempBezeichnung As String
-                TempBezeichnung = rs_DOK_Neueinträearchivieren.sBezeichnung.Value + " " + TempBez
-                rs_DOK_Neueinträearchivieren.sBezeichnung = TempBezeichnung
+                rs_DOK_Neueinträearchivieren.sBezeichnung = rs_DOK_Neueinträearchivieren.sBezeichnung.Value + " " + TempBez
             End If
 
             If Herkunftsapplikation.Rows(0)(1) = "EDKB09" Then

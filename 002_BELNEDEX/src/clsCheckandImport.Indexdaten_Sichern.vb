@@ -332,7 +332,7 @@ Partial Public Class clsCheckandImport
         Dim import_ds As DataSet
         Dim Statement As String
         Dim indexdata_ds As New DataSet
-        Dim indexdata_zeile As New DataTable
+        Dim indexdata_zeile As DataTable
 
         ' Clone copies only the schema. Exactly one row, this import's row, goes into the DataSet
         ' written as XML.

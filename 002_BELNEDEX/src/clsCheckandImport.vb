@@ -208,7 +208,7 @@ Partial Public Class clsCheckandImport
                 If (AvqSST.edkDokNr Is Nothing) Then
                     doknr = "EDKB08"
                 Else
-                    doknr = AvqSST.edkDokNr.ToString()
+                    doknr = AvqSST.edkDokNr
                 End If
 
                 ' And does not short-circuit, so Uebersteuerung_AVQSend reads its file and may
@@ -259,7 +259,7 @@ Partial Public Class clsCheckandImport
                 ' semicolon is at index 2 or later. E.g. "AB;1234;x" gives "1234"; otherwise sbnr
                 ' stays "0".
                 If dokumentwert2.IndexOf(";") > 1 Then
-                    sbnr = dokumentwert2.Split(";")(1).ToString()
+                    sbnr = dokumentwert2.Split(";")(1)
                 End If
 
                 clsedex_sb.iSerienbriefnr = sbnr
@@ -284,11 +284,11 @@ Partial Public Class clsCheckandImport
                 Next
 
                 If (anz_sb_bestaetigt <> anz_sb_importiert) Then
-                    Journal.Insert_Journal("", "", "", "", "", "EDKB08: Dok-Import fehlerhaft SBNr " + sbnr.ToString() + " Bestaetigt: " + anz_sb_bestaetigt.ToString() + " Importiert: " + anz_sb_importiert.ToString(), "", "")
+                    Journal.Insert_Journal("", "", "", "", "", "EDKB08: Dok-Import fehlerhaft SBNr " + sbnr + " Bestaetigt: " + anz_sb_bestaetigt.ToString() + " Importiert: " + anz_sb_importiert.ToString(), "", "")
 
-                    send_mail("archiv@bank.example", "EDKB08 NOK: Import fehlerhaft", "Dok-Import fehlerhaft" + " SBNr " + sbnr.ToString() + " Bestaetigt: " + anz_sb_bestaetigt.ToString() + " Importiert: " + anz_sb_importiert.ToString())
+                    send_mail("archiv@bank.example", "EDKB08 NOK: Import fehlerhaft", "Dok-Import fehlerhaft" + " SBNr " + sbnr + " Bestaetigt: " + anz_sb_bestaetigt.ToString() + " Importiert: " + anz_sb_importiert.ToString())
                 Else
-                    Journal.Insert_Journal("", "", "", "", "", "EDKB08: Dok-Import erfolgreich SBNr " + sbnr.ToString() + " Bestaetigt: " + anz_sb_bestaetigt.ToString() + " Importiert: " + anz_sb_importiert.ToString(), "", "")
+                    Journal.Insert_Journal("", "", "", "", "", "EDKB08: Dok-Import erfolgreich SBNr " + sbnr + " Bestaetigt: " + anz_sb_bestaetigt.ToString() + " Importiert: " + anz_sb_importiert.ToString(), "", "")
                 End If
 
 
@@ -298,7 +298,7 @@ Partial Public Class clsCheckandImport
             End If
         Catch
 
-            Journal.Insert_Journal("", "", "", "", "", "EDKB09: SBNr " + sbnr.ToString() + " konnte nicht geprüft werden.", "", "")
+            Journal.Insert_Journal("", "", "", "", "", "EDKB09: SBNr " + sbnr + " konnte nicht geprüft werden.", "", "")
         End Try
 
 
@@ -331,8 +331,8 @@ Partial Public Class clsCheckandImport
         End Try
 
         If (Uebersteuerung_AVQSend = True) Then
-            PrintOut("Übersteuerung AVQ-Send DokTyp-Nr: " + doktypnr.ToString)
-            Journal.Insert_Journal("", "", "", "", "", "Uebersteuerung_AVQ-Send: " + doktypnr.ToString, "", "")
+            PrintOut("Übersteuerung AVQ-Send DokTyp-Nr: " + doktypnr)
+            Journal.Insert_Journal("", "", "", "", "", "Uebersteuerung_AVQ-Send: " + doktypnr, "", "")
         End If
 
         Return Uebersteuerung_AVQSend
@@ -584,7 +584,6 @@ Partial Public Class clsCheckandImport
 
         ' Fnkt is left empty for an unknown function, so none of the function-specific checks in
         ' Checkdata can match it.
-        Me.Fnkt = ""
         Me.Fnkt = Fnkt
 
         Select Case UCase(Fnkt)

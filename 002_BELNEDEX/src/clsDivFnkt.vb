@@ -102,9 +102,7 @@ Public Class clsDivFnkt
         ' Documents with a barcode sticker are looked up with the OFFEDK prefix replaced by
         ' ImportPraefix.
         If (barcodekleberdokument) Then
-            Dim temp As String = sDokumentID
-            temp = temp.Replace("OFFEDK", ImportPraefix)
-            sKey = temp
+            sKey = sDokumentID.Replace("OFFEDK", ImportPraefix)
         End If
         Try
 

@@ -230,8 +230,7 @@ Public Class clsIndexData
                 FileOpen(22, Me.IndexFileName & ".tmp", OpenMode.Output)
                 While Not EOF(21)
                     line = LineInput(21)
-                    Dim pl As String = parsexml(line)
-                    PrintLine(22, pl)
+                    PrintLine(22, parsexml(line))
                 End While
                 FileClose(21)
                 FileClose(22)

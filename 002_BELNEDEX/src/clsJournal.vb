@@ -211,8 +211,7 @@ Public Class clsJournal
     ''' Print_Log_Batch uses Applname instead.
     ''' </summary>
     Function Print_Log(ByVal Applid As Integer, ByVal Applname As String, ByVal type As String) As String
-        Dim tmptab As DataTable = New DataTable
-        tmptab = Get_Journaldata(Applid)
+        Dim tmptab As DataTable = Get_Journaldata(Applid)
         Dim tmpds As DataSet = New DataSet
         tmpds.Tables.Add(tmptab)
 
@@ -221,8 +220,7 @@ Public Class clsJournal
     End Function
     Function Print_Log_Batch(ByVal Applid As Integer, ByVal Applname As String, ByVal type As String) As String
 
-        Dim tmptab As DataTable = New DataTable
-        tmptab = Get_Journaldata(Applid)
+        Dim tmptab As DataTable = Get_Journaldata(Applid)
         Dim tmpds As DataSet = New DataSet
         tmpds.Tables.Add(tmptab)
 

@@ -728,7 +728,7 @@ Namespace edokadb
 			Set(ByVal Value As SqlInt32)
 				' A NULL is refused here, but a field that was never assigned is still Null and is
 				' sent as such.
-				If DirectCast(Value, SqlInt32).IsNull Then
+				If Value.IsNull Then
 					Throw New ArgumentOutOfRangeException("iDokumenttypnr", "iDokumenttypnr can't be NULL")
 				Else
 					m_iDokumenttypnr = Value
@@ -764,7 +764,7 @@ Namespace edokadb
 				Return m_bZu_vercolden
 			End Get
 			Set(ByVal Value As SqlBoolean)
-				If DirectCast(Value, SqlBoolean).IsNull Then
+				If Value.IsNull Then
 					Throw New ArgumentOutOfRangeException("bZu_vercolden", "bZu_vercolden can't be NULL")
 				Else
 					m_bZu_vercolden = Value
@@ -777,7 +777,7 @@ Namespace edokadb
 				Return m_bZu_retournieren
 			End Get
 			Set(ByVal Value As SqlBoolean)
-				If DirectCast(Value, SqlBoolean).IsNull Then
+				If Value.IsNull Then
 					Throw New ArgumentOutOfRangeException("bZu_retournieren", "bZu_retournieren can't be NULL")
 				Else
 					m_bZu_retournieren = Value
@@ -790,7 +790,7 @@ Namespace edokadb
 				Return m_bEingang_ersetzt_ausgang
 			End Get
 			Set(ByVal Value As SqlBoolean)
-				If DirectCast(Value, SqlBoolean).IsNull Then
+				If Value.IsNull Then
 					Throw New ArgumentOutOfRangeException("bEingang_ersetzt_ausgang", "bEingang_ersetzt_ausgang can't be NULL")
 				Else
 					m_bEingang_ersetzt_ausgang = Value
@@ -803,7 +803,7 @@ Namespace edokadb
 				Return m_bWird_importiert
 			End Get
 			Set(ByVal Value As SqlBoolean)
-				If DirectCast(Value, SqlBoolean).IsNull Then
+				If Value.IsNull Then
 					Throw New ArgumentOutOfRangeException("bWird_importiert", "bWird_importiert can't be NULL")
 				Else
 					m_bWird_importiert = Value
@@ -816,7 +816,7 @@ Namespace edokadb
 				Return m_iAnzahl_tage
 			End Get
 			Set(ByVal Value As SqlInt32)
-				If DirectCast(Value, SqlInt32).IsNull Then
+				If Value.IsNull Then
 					Throw New ArgumentOutOfRangeException("iAnzahl_tage", "iAnzahl_tage can't be NULL")
 				Else
 					m_iAnzahl_tage = Value
@@ -829,7 +829,7 @@ Namespace edokadb
 				Return m_iDbearbeitungszeit
 			End Get
 			Set(ByVal Value As SqlInt32)
-				If DirectCast(Value, SqlInt32).IsNull Then
+				If Value.IsNull Then
 					Throw New ArgumentOutOfRangeException("iDbearbeitungszeit", "iDbearbeitungszeit can't be NULL")
 				Else
 					m_iDbearbeitungszeit = Value
@@ -842,7 +842,7 @@ Namespace edokadb
 				Return m_iTage_mutation
 			End Get
 			Set(ByVal Value As SqlInt32)
-				If DirectCast(Value, SqlInt32).IsNull Then
+				If Value.IsNull Then
 					Throw New ArgumentOutOfRangeException("iTage_mutation", "iTage_mutation can't be NULL")
 				Else
 					m_iTage_mutation = Value
@@ -855,7 +855,7 @@ Namespace edokadb
 				Return m_bPartnersaldierung_statusalt
 			End Get
 			Set(ByVal Value As SqlBoolean)
-				If DirectCast(Value, SqlBoolean).IsNull Then
+				If Value.IsNull Then
 					Throw New ArgumentOutOfRangeException("bPartnersaldierung_statusalt", "bPartnersaldierung_statusalt can't be NULL")
 				Else
 					m_bPartnersaldierung_statusalt = Value
@@ -868,7 +868,7 @@ Namespace edokadb
 				Return m_bWird_nicht_geloescht
 			End Get
 			Set(ByVal Value As SqlBoolean)
-				If DirectCast(Value, SqlBoolean).IsNull Then
+				If Value.IsNull Then
 					Throw New ArgumentOutOfRangeException("bWird_nicht_geloescht", "bWird_nicht_geloescht can't be NULL")
 				Else
 					m_bWird_nicht_geloescht = Value
@@ -881,7 +881,7 @@ Namespace edokadb
 				Return m_bVertrauliches_dokument
 			End Get
 			Set(ByVal Value As SqlBoolean)
-				If DirectCast(Value, SqlBoolean).IsNull Then
+				If Value.IsNull Then
 					Throw New ArgumentOutOfRangeException("bVertrauliches_dokument", "bVertrauliches_dokument can't be NULL")
 				Else
 					m_bVertrauliches_dokument = Value
@@ -894,7 +894,7 @@ Namespace edokadb
 				Return m_bUnterschrift_links
 			End Get
 			Set(ByVal Value As SqlBoolean)
-				If DirectCast(Value, SqlBoolean).IsNull Then
+				If Value.IsNull Then
 					Throw New ArgumentOutOfRangeException("bUnterschrift_links", "bUnterschrift_links can't be NULL")
 				Else
 					m_bUnterschrift_links = Value
@@ -907,7 +907,7 @@ Namespace edokadb
 				Return m_bUnterschrift_rechts
 			End Get
 			Set(ByVal Value As SqlBoolean)
-				If DirectCast(Value, SqlBoolean).IsNull Then
+				If Value.IsNull Then
 					Throw New ArgumentOutOfRangeException("bUnterschrift_rechts", "bUnterschrift_rechts can't be NULL")
 				Else
 					m_bUnterschrift_rechts = Value
@@ -920,7 +920,7 @@ Namespace edokadb
 				Return m_iMonate_bis_zur_archivierung
 			End Get
 			Set(ByVal Value As SqlInt32)
-				If DirectCast(Value, SqlInt32).IsNull Then
+				If Value.IsNull Then
 					Throw New ArgumentOutOfRangeException("iMonate_bis_zur_archivierung", "iMonate_bis_zur_archivierung can't be NULL")
 				Else
 					m_iMonate_bis_zur_archivierung = Value
@@ -933,7 +933,7 @@ Namespace edokadb
 				Return m_iAufbewahrungsfrist_elektronisch
 			End Get
 			Set(ByVal Value As SqlInt32)
-				If DirectCast(Value, SqlInt32).IsNull Then
+				If Value.IsNull Then
 					Throw New ArgumentOutOfRangeException("iAufbewahrungsfrist_elektronisch", "iAufbewahrungsfrist_elektronisch can't be NULL")
 				Else
 					m_iAufbewahrungsfrist_elektronisch = Value
@@ -946,7 +946,7 @@ Namespace edokadb
 				Return m_iAufbewahrungsfrist_physisch
 			End Get
 			Set(ByVal Value As SqlInt32)
-				If DirectCast(Value, SqlInt32).IsNull Then
+				If Value.IsNull Then
 					Throw New ArgumentOutOfRangeException("iAufbewahrungsfrist_physisch", "iAufbewahrungsfrist_physisch can't be NULL")
 				Else
 					m_iAufbewahrungsfrist_physisch = Value
@@ -1051,7 +1051,7 @@ Namespace edokadb
 				Return m_iDokumentart_coldausgang
 			End Get
 			Set(ByVal Value As SqlInt32)
-				If DirectCast(Value, SqlInt32).IsNull Then
+				If Value.IsNull Then
 					Throw New ArgumentOutOfRangeException("iDokumentart_coldausgang", "iDokumentart_coldausgang can't be NULL")
 				Else
 					m_iDokumentart_coldausgang = Value
@@ -1064,7 +1064,7 @@ Namespace edokadb
 				Return m_iDokumentart_coldeingang
 			End Get
 			Set(ByVal Value As SqlInt32)
-				If DirectCast(Value, SqlInt32).IsNull Then
+				If Value.IsNull Then
 					Throw New ArgumentOutOfRangeException("iDokumentart_coldeingang", "iDokumentart_coldeingang can't be NULL")
 				Else
 					m_iDokumentart_coldeingang = Value
@@ -1125,7 +1125,7 @@ Namespace edokadb
 				Return m_bAmsdokument
 			End Get
 			Set(ByVal Value As SqlBoolean)
-				If DirectCast(Value, SqlBoolean).IsNull Then
+				If Value.IsNull Then
 					Throw New ArgumentOutOfRangeException("bAmsdokument", "bAmsdokument can't be NULL")
 				Else
 					m_bAmsdokument = Value

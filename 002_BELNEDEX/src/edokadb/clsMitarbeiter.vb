@@ -290,7 +290,7 @@ Namespace edokadb
 					' mitarbeiternr, fuermandant, showtip and partnernr are read without a DBNull
 					' check, in line with their setters refusing Null; a NULL in any of them makes
 					' the cast throw and the whole call fail.
-					m_iMitarbeiternr = CInt(CType(toReturn.Rows(0)("mitarbeiternr"), Integer))
+					m_iMitarbeiternr = CType(toReturn.Rows(0)("mitarbeiternr"), Integer)
 					' Each nullable column maps DBNull to the SqlType's Null, so a missing value
 					' stays distinct from an empty string, 0 or False.
 					If toReturn.Rows(0)("vorname") Is DBNull.Value Then
@@ -341,50 +341,50 @@ Namespace edokadb
 					If toReturn.Rows(0)("funktionnr") Is DBNull.Value Then
 						m_iFunktionnr = SqlInt32.Null
 					Else
-						m_iFunktionnr = CInt(CType(toReturn.Rows(0)("funktionnr"), Integer))
+						m_iFunktionnr = CType(toReturn.Rows(0)("funktionnr"), Integer)
 					End If
 					If toReturn.Rows(0)("sprache") Is DBNull.Value Then
 						m_iSprache = SqlInt32.Null
 					Else
-						m_iSprache = CInt(CType(toReturn.Rows(0)("sprache"), Integer))
+						m_iSprache = CType(toReturn.Rows(0)("sprache"), Integer)
 					End If
-					m_iFuermandant = CInt(CType(toReturn.Rows(0)("fuermandant"), Integer))
-					m_bShowtip = CBool(CType(toReturn.Rows(0)("showtip"), Boolean))
-					m_iPartnernr = CInt(CType(toReturn.Rows(0)("partnernr"), Integer))
+					m_iFuermandant = CType(toReturn.Rows(0)("fuermandant"), Integer)
+					m_bShowtip = CType(toReturn.Rows(0)("showtip"), Boolean)
+					m_iPartnernr = CType(toReturn.Rows(0)("partnernr"), Integer)
 					If toReturn.Rows(0)("mandantnr") Is DBNull.Value Then
 						m_iMandantnr = SqlInt32.Null
 					Else
-						m_iMandantnr = CInt(CType(toReturn.Rows(0)("mandantnr"), Integer))
+						m_iMandantnr = CType(toReturn.Rows(0)("mandantnr"), Integer)
 					End If
 					If toReturn.Rows(0)("aktiv") Is DBNull.Value Then
 						m_bAktiv = SqlBoolean.Null
 					Else
-						m_bAktiv = CBool(CType(toReturn.Rows(0)("aktiv"), Boolean))
+						m_bAktiv = CType(toReturn.Rows(0)("aktiv"), Boolean)
 					End If
 					If toReturn.Rows(0)("erstellt_am") Is DBNull.Value Then
 						m_daErstellt_am = SqlDateTime.Null
 					Else
-						m_daErstellt_am = CDate(CType(toReturn.Rows(0)("erstellt_am"), Date))
+						m_daErstellt_am = CType(toReturn.Rows(0)("erstellt_am"), Date)
 					End If
 					If toReturn.Rows(0)("mutiert_am") Is DBNull.Value Then
 						m_daMutiert_am = SqlDateTime.Null
 					Else
-						m_daMutiert_am = CDate(CType(toReturn.Rows(0)("mutiert_am"), Date))
+						m_daMutiert_am = CType(toReturn.Rows(0)("mutiert_am"), Date)
 					End If
 					If toReturn.Rows(0)("mutierer") Is DBNull.Value Then
 						m_iMutierer = SqlInt32.Null
 					Else
-						m_iMutierer = CInt(CType(toReturn.Rows(0)("mutierer"), Integer))
+						m_iMutierer = CType(toReturn.Rows(0)("mutierer"), Integer)
 					End If
 					If toReturn.Rows(0)("Mailempfang") Is DBNull.Value Then
 						m_bMailempfang = SqlBoolean.Null
 					Else
-						m_bMailempfang = CBool(CType(toReturn.Rows(0)("Mailempfang"), Boolean))
+						m_bMailempfang = CType(toReturn.Rows(0)("Mailempfang"), Boolean)
 					End If
 					If toReturn.Rows(0)("EdokaMesasge") Is DBNull.Value Then
 						m_bEdokaMesasge = SqlBoolean.Null
 					Else
-						m_bEdokaMesasge = CBool(CType(toReturn.Rows(0)("EdokaMesasge"), Boolean))
+						m_bEdokaMesasge = CType(toReturn.Rows(0)("EdokaMesasge"), Boolean)
 					End If
 					If toReturn.Rows(0)("funktion") Is DBNull.Value Then
 						m_sFunktion = SqlString.Null
@@ -394,7 +394,7 @@ Namespace edokadb
 					If toReturn.Rows(0)("MailDirektVersenden") Is DBNull.Value Then
 						m_bMailDirektVersenden = SqlBoolean.Null
 					Else
-						m_bMailDirektVersenden = CBool(CType(toReturn.Rows(0)("MailDirektVersenden"), Boolean))
+						m_bMailDirektVersenden = CType(toReturn.Rows(0)("MailDirektVersenden"), Boolean)
 					End If
 					If toReturn.Rows(0)("Rang") Is DBNull.Value Then
 						m_sRang = SqlString.Null
@@ -404,22 +404,22 @@ Namespace edokadb
 					If toReturn.Rows(0)("MailDokumentrueckgang") Is DBNull.Value Then
 						m_bMailDokumentrueckgang = SqlBoolean.Null
 					Else
-						m_bMailDokumentrueckgang = CBool(CType(toReturn.Rows(0)("MailDokumentrueckgang"), Boolean))
+						m_bMailDokumentrueckgang = CType(toReturn.Rows(0)("MailDokumentrueckgang"), Boolean)
 					End If
 					If toReturn.Rows(0)("klassifizierung") Is DBNull.Value Then
 						m_iKlassifizierung = SqlInt32.Null
 					Else
-						m_iKlassifizierung = CInt(CType(toReturn.Rows(0)("klassifizierung"), Integer))
+						m_iKlassifizierung = CType(toReturn.Rows(0)("klassifizierung"), Integer)
 					End If
 					If toReturn.Rows(0)("edoka_mail") Is DBNull.Value Then
 						m_bEdoka_mail = SqlBoolean.Null
 					Else
-						m_bEdoka_mail = CBool(CType(toReturn.Rows(0)("edoka_mail"), Boolean))
+						m_bEdoka_mail = CType(toReturn.Rows(0)("edoka_mail"), Boolean)
 					End If
 					If toReturn.Rows(0)("journalisierung") Is DBNull.Value Then
 						m_bJournalisierung = SqlBoolean.Null
 					Else
-						m_bJournalisierung = CBool(CType(toReturn.Rows(0)("journalisierung"), Boolean))
+						m_bJournalisierung = CType(toReturn.Rows(0)("journalisierung"), Boolean)
 					End If
 				End If
 				Return toReturn
