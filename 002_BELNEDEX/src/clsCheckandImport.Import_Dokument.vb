@@ -326,19 +326,19 @@ Partial Public Class clsCheckandImport
             ' "Vertrag V123 X". If the KATASTER column is missing, the catch builds the text
             ' without it.
             If Herkunftsapplikation.Rows(0)(1) = "VITRUV" Or Herkunftsapplikation.Rows(0)(1) = "DIMENSIONS" Then
-                Dim Ergaencung As String
-                Ergaencung = ""
+                Dim Ergaenzung As String
+                Ergaenzung = ""
                 If Herkunftsapplikation.Rows(0)(1) = "VITRUV" Then
-                    Ergaencung = " V"
+                    Ergaenzung = " V"
                 End If
                 If Herkunftsapplikation.Rows(0)(1) = "DIMENSIONS" Then
-                    Ergaencung = " WD"
+                    Ergaenzung = " WD"
                 End If
                 Dim TempBez As String
                 Try
-                    TempBez = rs_DOK_Neueinträearchivieren.sBezeichnung.Value + Ergaencung + IndexData.Rows(datarow)("KATASTER").ToString + " " + IndexData.Rows(datarow)("Ort").ToString
+                    TempBez = rs_DOK_Neueinträearchivieren.sBezeichnung.Value + Ergaenzung + IndexData.Rows(datarow)("KATASTER").ToString + " " + IndexData.Rows(datarow)("Ort").ToString
                 Catch
-                    TempBez = rs_DOK_Neueinträearchivieren.sBezeichnung.Value + Ergaencung + IndexData.Rows(datarow)("Ort").ToString
+                    TempBez = rs_DOK_Neueinträearchivieren.sBezeichnung.Value + Ergaenzung + IndexData.Rows(datarow)("Ort").ToString
                 End Try
                 rs_DOK_Neueinträearchivieren.sBezeichnung = TempBez
             End If
